@@ -1,0 +1,113 @@
+Public Class FormImportSDS
+
+    ''' <summary>
+    ''' Maps the list number shown before each entry to the file's full path.
+    ''' </summary>
+    Public lista As New Hashtable
+    Public contador As Integer = 0
+    ''' <summary>
+    ''' Only the Import button sets this; closing with Close or the window frame leaves it
+    ''' unchanged.
+    ''' </summary>
+    Public estadoimportacion As Boolean = False
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+
+        Dim OpenFileDialog1 As New OpenFileDialog
+        OpenFileDialog1.Filter = "SDS exported file (*.txt)|*.txt"
+        OpenFileDialog1.FilterIndex = 1
+        OpenFileDialog1.Multiselect = True
+
+
+        ' If the user selected files then add the new ones to the import list
+        Dim result As DialogResult = OpenFileDialog1.ShowDialog()
+        If (result = DialogResult.OK) Then
+            For Each file As String In OpenFileDialog1.FileNames
+                Dim valida As Boolean = False
+                For Each nn In lista.Keys
+                    Dim vvv2 As String = lista(nn)
+
+                    ' Any listed path that contains the selected path counts as a match, so that
+                    ' file is skipped.
+                    If vvv2.IndexOf(file) > -1 Then
+                        valida = True
+                    End If
+
+                Next
+                If valida = False Then
+                    contador = contador + 1
+                    ' Entries read "number - file name"; Remove parses the number from the text
+                    ' before the first hyphen.
+                    Me.filesImport.Items.Add(contador & " - " & file.Substring(file.LastIndexOf("\") + 1))
+                    Me.lista.Add(contador, file)
+                End If
+
+            Next
+
+        End If
+        Me.filesImport.Invalidate()
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        If Me.filesImport.SelectedIndex > -1 Then
+
+            Dim selected As String = Me.filesImport.SelectedItem.ToString
+            Dim iselected As String = Trim(selected.Split("-")(0))
+
+            ' Entries are renumbered from 1 in the Hashtable's enumeration order; removing 2 of 1,
+            ' 2, 3 leaves two entries numbered 1 and 2.
+            Me.filesImport.Items.Clear()
+            Me.lista.Remove(CInt(iselected))
+            Dim newlist As New Hashtable
+            contador = 0
+            For Each nn In lista.Keys
+                Dim vvv1 As String = nn
+                Dim vvv2 As String = lista(CInt(vvv1))
+                contador = contador + 1
+                newlist.Add(contador, vvv2)
+                Me.filesImport.Items.Add(contador & " - " & vvv2.Substring(vvv2.LastIndexOf("\") + 1))
+            Next
+            lista = newlist
+            Me.Update()
+        End If
+
+
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        estadoimportacion = True
+        Me.Close()
+    End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+        Me.Close()
+    End Sub
+
+    Private Sub FormImportFluigdim_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+    End Sub
+
+    Private Sub filesImport_DrawItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles filesImport.DrawItem
+        If e.Index = -1 Then Exit Sub
+        e.DrawBackground()
+
+
+        If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
+            e.Graphics.FillRectangle(Brushes.LightGreen, e.Bounds)
+        Else
+            ' Even rows keep the background from DrawBackground; odd rows are tinted.
+            If (e.Index Mod 2 = 0) Then
+            Else
+                e.Graphics.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#d7e7f0")), e.Bounds)
+            End If
+        End If
+
+        Using b As SolidBrush = New SolidBrush(e.ForeColor)
+            e.Graphics.DrawString(filesImport.GetItemText(filesImport.Items(e.Index)), e.Font, b, e.Bounds)
+        End Using
+        e.DrawFocusRectangle()
+
+
+    End Sub
+
+End Class
