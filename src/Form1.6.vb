@@ -18,6 +18,7 @@ Partial Public Class Form1
 
         Dim frmimportGeneric As New FormImportGeneric
         frmimportGeneric.ShowDialog()
+        If Not frmimportGeneric.estadoimportacion Then Exit Sub
 
         For Each codigoid As Integer In frmimportGeneric.lista.Keys
 
@@ -284,6 +285,7 @@ Partial Public Class Form1
         'show form for doing the import
         Dim frmimportOpen As New FormImportOpenArray
         frmimportOpen.ShowDialog()
+        If Not frmimportOpen.estadoimportacion Then Exit Sub
 
 
         Dim fileImported As Boolean = False
@@ -579,5 +581,149 @@ Partial Public Class Form1
 
     Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
         ChartGroup.ShowDialog()
+    End Sub
+
+    Private Sub FluidigmCsvFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FluidigmCsvFileToolStripMenuItem.Click
+        Dim frmimportFluidigm As New FormImportFluigdim
+        frmimportFluidigm.ShowDialog()
+        If frmimportFluidigm.estadoimportacion Then importFiles(frmimportFluidigm.lista, AddressOf readFluidigmFile)
+    End Sub
+
+    Private Sub SDSTxtFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SDSTxtFileToolStripMenuItem.Click
+        Dim frmimportSDS As New FormImportSDS
+        frmimportSDS.ShowDialog()
+        If frmimportSDS.estadoimportacion Then importFiles(frmimportSDS.lista, AddressOf readSDSFile)
+    End Sub
+
+    ''' <summary>
+    ''' Imports each file of an import form's list with the reader of its format. Each file gets its
+    ''' own Try, so a bad file is reported and skipped while the others still import.
+    ''' </summary>
+    Friend Sub importFiles(ByVal lista As Hashtable, ByVal readFile As Func(Of Integer, String, Boolean))
+        Dim fileImported As Boolean = False
+        Dim rowAdded As String = ""
+        For Each codigoid As Integer In lista.Keys
+            Dim ficheroin As String = lista(codigoid)
+            Dim fichero As Integer = FreeFile()
+            Try
+                FileOpen(fichero, ficheroin, OpenMode.Input)
+                If readFile(fichero, ficheroin) Then
+                    fileImported = True
+                    rowAdded = rowAdded + vbNewLine + ficheroin.Substring(ficheroin.LastIndexOf("\") + 1)
+                Else
+                    MsgBoxUtil.HackMessageBox(New String() {"Ok", "No", "Cancel"})
+                    MsgBox("File is not valid or is corrupted:" + ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), MsgBoxStyle.Information)
+                End If
+            Catch ex As Exception
+                MsgBoxUtil.HackMessageBox(New String() {"Ok", "No", "Cancel"})
+                MsgBox("File is not valid or is corrupted: " + ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), MsgBoxStyle.Exclamation)
+            Finally
+                FileClose(fichero)
+            End Try
+        Next
+
+        If fileImported Then
+            tbData.Sort(tbData.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+            loadBoxAssay()
+
+            MsgBoxUtil.HackMessageBox(New String() {"Ok"})
+            MsgBox("Files imported:" + vbNewLine + rowAdded, MsgBoxStyle.Information)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fluidigm csv: ';' fields. The data are the lines after the one whose first field is ID, with
+    ''' the sample in field 1, the assay (detector) in field 4 and the Ct in field 6, 999 where there
+    ''' was no call. Returns whether the ID line was found.
+    ''' </summary>
+    Friend Function readFluidigmFile(ByVal fichero As Integer, ByVal ficheroin As String) As Boolean
+        Dim detectHeader As Boolean = False
+        Do While Not EOF(fichero)
+            Dim valores As String = LineInput(fichero)
+            Dim targets As String() = valores.Split(";"c)
+            If targets(0) = "ID" Then
+                detectHeader = True
+            ElseIf detectHeader And valores.Trim <> "" Then
+                addImportedCt(targets(4), targets(1), targets(6), ficheroin)
+            End If
+        Loop
+        Return detectHeader
+    End Function
+
+    ''' <summary>
+    ''' SDS txt: tab-separated, under a header line that starts with Well and names the columns
+    ''' Sample Name, Detector Name and Ct; a Ct of Undetermined counts as 999. Returns whether the
+    ''' header was found.
+    ''' </summary>
+    Friend Function readSDSFile(ByVal fichero As Integer, ByVal ficheroin As String) As Boolean
+        Dim header As String() = Nothing
+        Do While Not EOF(fichero)
+            Dim valores As String = LineInput(fichero)
+            Dim fields As String() = valores.Split(Chr(9))
+            If header Is Nothing Then
+                If fields(0).Trim = "Well" Then header = fields.Select(Function(f) f.Trim).ToArray()
+            ElseIf valores.Trim <> "" Then
+                Dim ct As String = fields(Array.IndexOf(header, "Ct"))
+                If ct = "Undetermined" Then ct = "999"
+                addImportedCt(fields(Array.IndexOf(header, "Detector Name")), fields(Array.IndexOf(header, "Sample Name")), ct, ficheroin)
+            End If
+        Loop
+        Return header IsNot Nothing
+    End Function
+
+    ''' <summary>
+    ''' Adds one imported well as the Generic and OpenArray imports do: the decimal separator
+    ''' setting applied to the Ct, a new assay entered in HashAssay, HashAssayPropierties and tbData
+    ''' together, a Ct of 999 kept only as a target's first entry, and the running average.
+    ''' </summary>
+    Private Sub addImportedCt(ByVal assayname As String, ByVal targetname As String, ByVal ct As String, ByVal ficheroin As String)
+        If My.Settings.general_delimeter.Contains("Other") Then ct = ct.Replace(".", ",")
+        If My.Settings.general_delimeter.Contains("English") Then ct = ct.Replace(",", ".")
+
+        If Not HashAssay.ContainsKey(assayname) Then
+            HashAssay.Add(assayname, New Hashtable)
+            HashAssayPropierties.Add(assayname, New AssayProperties)
+            tbData.Rows.Add(New String() {assayname})
+        End If
+        Dim tablax As Hashtable = HashAssay.Item(assayname)
+        'it was a undetermined triplicate
+        If tablax.ContainsKey(targetname) And ct = "999" Then Exit Sub
+
+        Dim sampleAM As New Sample
+        global_codigoid = global_codigoid + 1
+        sampleAM.AddData(global_codigoid, ct, ct, 0, 0, False, ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
+        If Not tablax.ContainsKey(targetname) Then
+            tablax.Add(targetname, New ArrayList From {sampleAM})
+            Exit Sub
+        End If
+
+        Dim sampleTargetAM As ArrayList = tablax(targetname)
+        sampleTargetAM.Add(sampleAM)
+        Dim Average = 0.0
+        For Each sampleA As Sample In sampleTargetAM
+            Average = Average + sampleA.Average
+        Next
+        Average = Average / sampleTargetAM.Count
+        For Each sampleA As Sample In sampleTargetAM
+            sampleA.Average = Average
+        Next
+    End Sub
+
+    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' With no assays loaded there is nothing to lose, so no prompt is shown.
+        If HashAssay.Count = 0 Then Exit Sub
+
+        MsgBoxUtil.HackMessageBox(New String() {"Yes", "No", "Cancel"})
+        Dim ans As Integer = MsgBox("Do you want to close the program? Save your data before!", vbYesNo + MsgBoxStyle.Question, "WARNING")
+        If ans <> vbYes Then e.Cancel = True
+    End Sub
+
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        Me.Close()
+    End Sub
+
+    Private Sub AboutDataAnalysisGeneExpressionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutDataAnalysisGeneExpressionToolStripMenuItem.Click
+        MsgBoxUtil.HackMessageBox(New String() {"Ok"})
+        MsgBox(My.Application.Info.ProductName & vbNewLine & String.Format("Version {0}", My.Application.Info.Version.ToString), MsgBoxStyle.Information, "About")
     End Sub
 End Class

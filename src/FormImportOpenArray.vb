@@ -138,7 +138,7 @@ Public Class FormImportOpenArray
         Savedialog.RestoreDirectory = True
         Try
             If Savedialog.ShowDialog = Windows.Forms.DialogResult.OK Then
-                File.WriteAllBytes(Savedialog.FileName, fileData)
+                System.IO.File.WriteAllBytes(Savedialog.FileName, fileData)
                 MsgBoxUtil.HackMessageBox({"Yes", "No", "Cancel"})
                 MsgBox("File imported!", MsgBoxStyle.Information)
             End If

@@ -1,0 +1,135 @@
+Imports System.Collections.Concurrent
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Drives the program's main window as a person would: all window work runs on one thread, as in
+''' the program, and the dialogs it opens are answered in turn from a timer inside their own
+''' modal loops.
+''' </summary>
+Public Module Window
+    Private ReadOnly work As New BlockingCollection(Of Action)
+    Private ReadOnly uiThread As Thread = StartUiThread()
+    Private ReadOnly pending As New Queue(Of Action(Of Form))
+    Private ReadOnly answered As New HashSet(Of Form)
+    Private WithEvents dialogTimer As System.Windows.Forms.Timer
+
+    Private Function StartUiThread() As Thread
+        Dim t As New Thread(Sub()
+                                For Each job As Action In work.GetConsumingEnumerable()
+                                    job()
+                                Next
+                            End Sub)
+        t.IsBackground = True
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>Runs a test's body on the window thread and hands back its failure.</summary>
+    Public Sub Run(ByVal body As Action)
+        Dim failure As Exception = Nothing
+        Using done As New ManualResetEventSlim
+            work.Add(Sub()
+                         Try
+                             body()
+                         Catch ex As Exception
+                             failure = ex
+                         Finally
+                             pending.Clear()
+                             done.Set()
+                         End Try
+                     End Sub)
+            done.Wait()
+        End Using
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
+    ''' <summary>The main window, shown and emptied, the way the program starts it.</summary>
+    Public Function MainWindow() As Form1
+        Dim frm As Form1 = Global.DataAnaysisGeneExpression.My.MyProject.Forms.Form1
+        If Not frm.Visible Then frm.Show()
+        frm.initInterface()
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    ''' <summary>Help > Example data, answered Yes.</summary>
+    Public Function WithExample() As Form1
+        Dim frm As Form1 = MainWindow()
+        Answer(Click("Yes"))
+        frm.mnu_helpexample.PerformClick()
+        Return frm
+    End Function
+
+    ''' <summary>The next dialogs that open are handled by these actions, one each.</summary>
+    Public Sub Answer(ByVal ParamArray actions As Action(Of Form)())
+        For Each a As Action(Of Form) In actions
+            pending.Enqueue(a)
+        Next
+        If dialogTimer Is Nothing Then dialogTimer = New System.Windows.Forms.Timer With {.Interval = 20}
+        dialogTimer.Start()
+    End Sub
+
+    Private Sub dialogTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles dialogTimer.Tick
+        If pending.Count = 0 Then
+            dialogTimer.Stop()
+            Return
+        End If
+        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If frm.Modal AndAlso frm.Visible AndAlso Not answered.Contains(frm) Then
+                answered.Add(frm)
+                pending.Dequeue()(frm)
+                Return
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Presses the button with this caption (access keys aside).</summary>
+    Public Function Click(ByVal caption As String, Optional ByVal seen As List(Of String) = Nothing) As Action(Of Form)
+        Return Sub(frm)
+                   If seen IsNot Nothing Then seen.Add(Said(frm))
+                   Controls(frm).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = caption).PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>Types a file name into a file dialog, or a text into an input box, then presses the button.</summary>
+    Public Function TypeIn(ByVal text As String, ByVal caption As String) As Action(Of Form)
+        Return Sub(frm)
+                   Dim box As Control = Controls(frm).FirstOrDefault(Function(c) c.Name = "fileNameComboBox")
+                   If box Is Nothing Then box = Controls(frm).OfType(Of TextBox)().First()
+                   box.Text = text
+                   Click(caption)(frm)
+               End Sub
+    End Function
+
+    ''' <summary>The text a message box shows, with its title.</summary>
+    Public Function Said(ByVal frm As Form) As String
+        Dim texts = frm.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(frm)))
+        Return frm.Text & ": " & String.Join(" ", texts)
+    End Function
+
+    Public Function Controls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Controls(c)))
+    End Function
+
+    ''' <summary>Raises a control's own event method, such as a grid's OnCellClick, as a click would.</summary>
+    Public Sub Raise(ByVal target As Object, ByVal method As String, ByVal args As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Shows the assay of this name, as a click on its name in the assay grid does.</summary>
+    Public Sub ShowAssay(ByVal frm As Form1, ByVal assay As String)
+        Dim row As DataGridViewRow = frm.tbData.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = assay)
+        frm.tbData.CurrentCell = row.Cells(0)
+        Raise(frm.tbData, "OnCellClick", New DataGridViewCellEventArgs(0, row.Index))
+    End Sub
+
+    ''' <summary>The replicates of a sample in an assay.</summary>
+    Public Function Replicates(ByVal assay As String, ByVal sample As String) As List(Of Sample)
+        Return CType(CType(HashAssay(assay), Hashtable)(sample), ArrayList).Cast(Of Sample)().ToList()
+    End Function
+End Module
