@@ -471,13 +471,16 @@ Partial Public Class Form1
                         If line.Cells(1).Value = assayControl Then
                             Dim cboCell As DataGridViewComboBoxCell = CType(line.Cells(posColumnaGroup), DataGridViewComboBoxCell)
                             ' A group typed into the DropDown combo is not yet in the cell's
-                            ' items. It is added to listgroupstr and the column's items are
-                            ' rebuilt from that list, so the new value is a valid combo entry.
+                            ' items. It is added to listgroupstr and to the column's items, which
+                            ' hold that list, so the new value is a valid combo entry. The editing
+                            ' combo follows the column's items by its selected item, which a typed
+                            ' name is not yet, so it is added and selected there first.
                             If Not cboCell.Items.Contains(e.FormattedValue) Then
                                 listgroupstr.Add(e.FormattedValue.ToString)
+                                Dim editing As ComboBox = TryCast(tbSample.EditingControl, ComboBox)
+                                If editing IsNot Nothing AndAlso editing.SelectedItem Is Nothing Then editing.SelectedIndex = editing.Items.Add(e.FormattedValue)
                                 Dim cbc As DataGridViewComboBoxColumn = TryCast(DirectCast(sender, DataGridView).CurrentCell.OwningColumn, DataGridViewComboBoxColumn)
-                                cbc.Items.Clear()
-                                cbc.Items.AddRange(listgroupstr.ToArray)
+                                cbc.Items.Add(e.FormattedValue.ToString)
                             End If
                             cboCell.Value = e.FormattedValue
 

@@ -64,4 +64,145 @@ Public Class JobTests
                 Assert.False(frm.IsDisposed)
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub SettingAnAssayTypeStoresIt()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                frm.tbData.Rows(0).Cells(Form1.posColumnaAssayType).Value = "Target"
+                Assert.Equal("Target", CType(HashAssayPropierties("ACTB"), AssayProperties).type)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SettingASampleTypeSetsItInEveryAssay()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                ShowAssay(frm, "TNF")
+                Dim row As DataGridViewRow = frm.tbSample.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "S2")
+                frm.tbSample.CurrentCell = row.Cells(Form1.posColumnaType)
+                frm.tbSample.BeginEdit(True)
+                CType(frm.tbSample.EditingControl, ComboBox).SelectedItem = "NTC"
+                Application.DoEvents()
+                For Each assay As String In {"ACTB", "GAPDH", "IL6", "TNF"}
+                    Assert.All(Replicates(assay, "S2"), Sub(s) Assert.Equal("NTC", s.Type))
+                Next
+                Assert.All(Replicates("TNF", "S2"), Sub(s) Assert.Equal(0.0, s.Quantity))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TypingAStandardQuantityStoresItAndANonNumberIsReportedAndCleared()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                ShowAssay(frm, "ACTB")
+                Dim row As DataGridViewRow = frm.tbSample.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "Std3")
+                frm.tbSample.CurrentCell = row.Cells(Form1.posColumnaQuantity)
+                frm.tbSample.BeginEdit(True)
+                frm.tbSample.EditingControl.Text = "250"
+                Validate(frm.tbSample, row.Cells(Form1.posColumnaQuantity))
+                Assert.All(Replicates("GAPDH", "Std3"), Sub(s) Assert.Equal(250.0, s.Quantity))
+
+                Dim seen As New List(Of String)
+                Answer(Click("OK", seen))
+                frm.tbSample.CurrentCell = row.Cells(Form1.posColumnaQuantity)
+                frm.tbSample.BeginEdit(True)
+                frm.tbSample.EditingControl.Text = "abc"
+                Validate(frm.tbSample, row.Cells(Form1.posColumnaQuantity))
+                Assert.Contains("Quantity Cell must be numeric: abc", seen.Single())
+                Assert.All(Replicates("ACTB", "Std3"), Sub(s) Assert.Equal(250.0, s.Quantity))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OmittingAReplicateChangesItsSampleAverage()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                ShowAssay(frm, "IL6")
+                Dim row As DataGridViewRow = frm.tbSample.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "S3")
+                Dim kept = Replicates("IL6", "S3").Where(Function(s) s.Id <> CInt(row.Cells(0).Value)).Select(Function(s) s.Ct).Average()
+                Raise(frm.tbSample, "OnCellContentClick", New DataGridViewCellEventArgs(Form1.posColumnaOmit, row.Index))
+                Assert.True(CBool(row.Cells(Form1.posColumnaOmit).Value))
+                Assert.True(Replicates("IL6", "S3").Single(Function(s) s.Id = CInt(row.Cells(0).Value)).Omit)
+                Dim other As DataGridViewRow = frm.tbSample.Rows.Cast(Of DataGridViewRow)().Last(Function(r) CStr(r.Cells(1).Value) = "S3")
+                Assert.Equal(kept, CDbl(other.Cells(Form1.posColumnaAverage).Value), 6)
+                Assert.Equal(11, frm.Chart1.Series("Unknown").Points.Count)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AGroupTypedOnAnUnknownSampleReachesEveryAssay()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                ShowAssay(frm, "TNF")
+                Dim row As DataGridViewRow = frm.tbSample.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "S1")
+                frm.tbSample.CurrentCell = row.Cells(Form1.posColumnaGroup)
+                frm.tbSample.BeginEdit(True)
+                frm.tbSample.EditingControl.Text = "Late"
+                Validate(frm.tbSample, row.Cells(Form1.posColumnaGroup), "Late")
+                For Each assay As String In {"ACTB", "GAPDH", "IL6", "TNF"}
+                    Assert.All(Replicates(assay, "S1"), Sub(s) Assert.Equal("Late", s.group))
+                Next
+                Assert.True(frm.colGroup.Items.Contains("Late"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RenamingASampleMovesItAndWarnsOfAUsedName()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                ShowAssay(frm, "TNF")
+                Dim row As DataGridViewRow = frm.tbSample.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "S4")
+                Dim id As Integer = CInt(row.Cells(0).Value)
+                frm.tbSample.CurrentCell = row.Cells(1)
+                Dim seen As New List(Of String)
+                Answer(TypeIn("S1", "OK"), Click("Yes", seen))
+                frm.RenameToolStripMenuItem.PerformClick()
+                Assert.Contains("already used", seen.Single())
+                Assert.Equal(2, Replicates("TNF", "S4").Count)
+                Assert.Equal(4, Replicates("TNF", "S1").Count)
+                Assert.Contains(id, Replicates("TNF", "S1").Select(Function(s) s.Id))
+                Assert.Equal(4, frm.tbSample.Rows.Cast(Of DataGridViewRow)().Count(Function(r) CStr(r.Cells(1).Value) = "S1"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheRegressionLineFollowsItsCheckBox()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                ShowAssay(frm, "GAPDH")
+                frm.CheckBox1.Checked = False
+                Assert.Empty(frm.Chart1.Series("Linear regression").Points)
+                frm.CheckBox1.Checked = True
+                Assert.Equal(15, frm.Chart1.Series("Linear regression").Points.Count)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ComparingTwoAssaysDrawsTheirCtDifferenceByQuantity()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                ShowAssay(frm, "IL6")
+                frm.cboxy1.SelectedItem = "IL6"
+                frm.cboxy2.SelectedItem = "ACTB"
+                frm.Button2.PerformClick()
+                Dim points = frm.Chart1.Series("Standard").Points
+                Assert.Equal(5, points.Count)
+                Dim expected As Double = Replicates("IL6", "Std1")(0).Average - Replicates("ACTB", "Std1")(0).Average
+                Assert.Contains(points, Function(p) p.XValue = 4 AndAlso Math.Abs(p.YValues(0) - expected) < 0.000001)
+                Assert.Equal(ChrW(8710) & " Ct", frm.Chart1.Titles(0).Text)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewProjectAnsweredYesEmptiesEverything()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                Answer(Click("Yes"))
+                frm.ToolStripButton1.PerformClick()
+                Assert.Equal(0, HashAssay.Count)
+                Assert.Equal(0, frm.tbData.Rows.Count)
+                Assert.Empty(frm.cboxy1.Items)
+            End Sub)
+    End Sub
 End Class

@@ -51,6 +51,8 @@ Public Module Window
     Public Function MainWindow() As Form1
         Dim frm As Form1 = Global.DataAnaysisGeneExpression.My.MyProject.Forms.Form1
         If Not frm.Visible Then frm.Show()
+        frm.tbSample.CancelEdit()
+        frm.tbSample.CurrentCell = Nothing
         frm.initInterface()
         Application.DoEvents()
         Return frm
@@ -119,6 +121,13 @@ Public Module Window
     Public Sub Raise(ByVal target As Object, ByVal method As String, ByVal args As EventArgs)
         target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>Validates a cell being edited, as leaving it does.</summary>
+    Public Sub Validate(ByVal grid As DataGridView, ByVal cell As DataGridViewCell, Optional ByVal formattedValue As Object = "")
+        Dim args As Object = GetType(DataGridViewCellValidatingEventArgs).GetConstructor(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic, Nothing, {GetType(Integer), GetType(Integer), GetType(Object)}, Nothing).Invoke({cell.ColumnIndex, cell.RowIndex, formattedValue})
+        Raise(grid, "OnCellValidating", args)
+        grid.EndEdit()
     End Sub
 
     ''' <summary>Shows the assay of this name, as a click on its name in the assay grid does.</summary>
