@@ -205,4 +205,29 @@ Public Class JobTests
                 Assert.Empty(frm.cboxy1.Items)
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub CalculateShowsTheProgressWindowAndComputesNormalisedQuantities()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                Dim progressSeen As Boolean = False
+                Using watch As New Threading.Timer(Sub(o)
+                                                       Try
+                                                           If Application.OpenForms.OfType(Of dlgProgress)().Any() Then progressSeen = True
+                                                       Catch
+                                                       End Try
+                                                   End Sub, Nothing, 0, 5)
+                    frm.Button1.PerformClick()
+                End Using
+                For i As Integer = 1 To 100
+                    Application.DoEvents()
+                    If Not Application.OpenForms.OfType(Of dlgProgress)().Any() Then Exit For
+                    Threading.Thread.Sleep(10)
+                Next
+                Assert.True(progressSeen)
+                Assert.False(Application.OpenForms.OfType(Of dlgProgress)().Any())
+                Assert.All(Replicates("IL6", "S3"), Sub(s) Assert.True(s.NormalizedQuantity > 1))
+                Assert.All(Replicates("IL6", "S1"), Sub(s) Assert.True(s.NormalizedQuantity < 0.2))
+            End Sub)
+    End Sub
 End Class

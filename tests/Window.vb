@@ -14,6 +14,7 @@ Public Module Window
     Private ReadOnly uiThread As Thread = StartUiThread()
     Private ReadOnly pending As New Queue(Of Action(Of Form))
     Private ReadOnly answered As New HashSet(Of Form)
+    Private ReadOnly unexpected As New List(Of String)
     Private WithEvents dialogTimer As System.Windows.Forms.Timer
 
     Private Function StartUiThread() As Thread
@@ -28,21 +29,29 @@ Public Module Window
         Return t
     End Function
 
-    ''' <summary>Runs a test's body on the window thread and hands back its failure.</summary>
+    ''' <summary>
+    ''' Runs a test's body on the window thread and hands back its failure. A dialog that no action
+    ''' expects is closed and fails the test, and so does a body that does not end in a minute.
+    ''' </summary>
     Public Sub Run(ByVal body As Action)
         Dim failure As Exception = Nothing
         Using done As New ManualResetEventSlim
             work.Add(Sub()
                          Try
+                             unexpected.Clear()
+                             If dialogTimer Is Nothing Then dialogTimer = New System.Windows.Forms.Timer With {.Interval = 20}
+                             dialogTimer.Start()
                              body()
+                             If unexpected.Count > 0 Then Throw New Exception("Unexpected dialogs: " & String.Join(" | ", unexpected))
                          Catch ex As Exception
                              failure = ex
                          Finally
+                             dialogTimer.Stop()
                              pending.Clear()
                              done.Set()
                          End Try
                      End Sub)
-            done.Wait()
+            If Not done.Wait(TimeSpan.FromMinutes(1)) Then Throw New TimeoutException("The window thread is stuck.")
         End Using
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
@@ -71,19 +80,28 @@ Public Module Window
         For Each a As Action(Of Form) In actions
             pending.Enqueue(a)
         Next
-        If dialogTimer Is Nothing Then dialogTimer = New System.Windows.Forms.Timer With {.Interval = 20}
-        dialogTimer.Start()
     End Sub
 
     Private Sub dialogTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles dialogTimer.Tick
-        If pending.Count = 0 Then
-            dialogTimer.Stop()
-            Return
-        End If
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If frm.Modal AndAlso frm.Visible AndAlso Not answered.Contains(frm) Then
                 answered.Add(frm)
-                pending.Dequeue()(frm)
+                ' A timer does not tick again inside its own tick, so a fresh one answers the
+                ' dialogs that this action opens.
+                CType(sender, System.Windows.Forms.Timer).Stop()
+                dialogTimer = New System.Windows.Forms.Timer With {.Interval = 20}
+                dialogTimer.Start()
+                If pending.Count > 0 Then
+                    Try
+                        pending.Dequeue()(frm)
+                    Catch ex As Exception
+                        unexpected.Add(ex.Message & " in " & Said(frm))
+                        frm.Close()
+                    End Try
+                Else
+                    unexpected.Add(Said(frm))
+                    frm.Close()
+                End If
                 Return
             End If
         Next
@@ -93,14 +111,28 @@ Public Module Window
     Public Function Click(ByVal caption As String, Optional ByVal seen As List(Of String) = Nothing) As Action(Of Form)
         Return Sub(frm)
                    If seen IsNot Nothing Then seen.Add(Said(frm))
-                   Controls(frm).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = caption).PerformClick()
+                   ' HackMessageBox's own timer writes the captions a moment later, as a person sees them.
+                   For i As Integer = 1 To 5
+                       Application.DoEvents()
+                       Thread.Sleep(10)
+                   Next
+                   For i As Integer = 1 To 100
+                       Dim btn As Button = Controls(frm).OfType(Of Button)().FirstOrDefault(Function(b) String.Equals(b.Text.Replace("&", ""), caption, StringComparison.OrdinalIgnoreCase))
+                       If btn IsNot Nothing Then
+                           btn.PerformClick()
+                           Return
+                       End If
+                       Application.DoEvents()
+                       Thread.Sleep(10)
+                   Next
+                   Throw New Exception("No button " & caption)
                End Sub
     End Function
 
     ''' <summary>Types a file name into a file dialog, or a text into an input box, then presses the button.</summary>
     Public Function TypeIn(ByVal text As String, ByVal caption As String) As Action(Of Form)
         Return Sub(frm)
-                   Dim box As Control = Controls(frm).FirstOrDefault(Function(c) c.Name = "fileNameComboBox")
+                   Dim box As Control = Controls(frm).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)
                    If box Is Nothing Then box = Controls(frm).OfType(Of TextBox)().First()
                    box.Text = text
                    Click(caption)(frm)
