@@ -542,8 +542,9 @@ Partial Public Class Form1
 
             End Using
 
-            ' Process.Start opens the PDF with the program Windows associates with .pdf files.
-            Process.Start(Path)
+            ' Process.Start opens the PDF with the program Windows associates with .pdf files. Under
+            ' Mono on Linux it does not open documents, so the PDF is handed to xdg-open there.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", Path) Else Process.Start(Path)
 
 
         Catch ex As Exception

@@ -51,7 +51,7 @@ Public Module Window
                              done.Set()
                          End Try
                      End Sub)
-            If Not done.Wait(TimeSpan.FromMinutes(1)) Then Throw New TimeoutException("The window thread is stuck.")
+            If Not done.Wait(TimeSpan.FromMinutes(1)) Then Throw New TimeoutException("The window thread is stuck: " & String.Join(", ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & If(f.Modal, " modal", "") & If(f.Visible, " visible", "") & If(answered.Contains(f), " answered", ""))) & "; " & pending.Count & " answers left; " & String.Join(" | ", unexpected))
         End Using
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
@@ -83,28 +83,35 @@ Public Module Window
     End Sub
 
     Private Sub dialogTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles dialogTimer.Tick
-        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If frm.Modal AndAlso frm.Visible AndAlso Not answered.Contains(frm) Then
-                answered.Add(frm)
-                ' A timer does not tick again inside its own tick, so a fresh one answers the
-                ' dialogs that this action opens.
-                CType(sender, System.Windows.Forms.Timer).Stop()
-                dialogTimer = New System.Windows.Forms.Timer With {.Interval = 20}
-                dialogTimer.Start()
-                If pending.Count > 0 Then
-                    Try
-                        pending.Dequeue()(frm)
-                    Catch ex As Exception
-                        unexpected.Add(ex.Message & " in " & Said(frm))
-                        frm.Close()
-                    End Try
-                Else
-                    unexpected.Add(Said(frm))
-                    frm.Close()
-                End If
-                Return
-            End If
-        Next
+        ' Only the dialog on top is answered: the one a person sees.
+        Dim frm As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        If frm Is Nothing OrElse answered.Contains(frm) Then Return
+        answered.Add(frm)
+        AddHandler frm.VisibleChanged, AddressOf Hidden
+        ' A timer does not tick again inside its own tick, so a fresh one answers the dialogs that
+        ' this action opens.
+        CType(sender, System.Windows.Forms.Timer).Stop()
+        dialogTimer = New System.Windows.Forms.Timer With {.Interval = 20}
+        dialogTimer.Start()
+        If pending.Count > 0 Then
+            Try
+                pending.Dequeue()(frm)
+            Catch ex As Exception
+                unexpected.Add(ex.Message & " in " & Said(frm))
+                frm.Close()
+            End Try
+        Else
+            unexpected.Add(Said(frm))
+            frm.Close()
+        End If
+    End Sub
+
+    ''' <summary>A dialog shown again, such as a form's default instance, is answered again.</summary>
+    Private Sub Hidden(ByVal sender As Object, ByVal e As EventArgs)
+        Dim frm As Form = CType(sender, Form)
+        If frm.Visible Then Return
+        answered.Remove(frm)
+        RemoveHandler frm.VisibleChanged, AddressOf Hidden
     End Sub
 
     ''' <summary>Presses the button with this caption (access keys aside).</summary>
