@@ -186,7 +186,7 @@ Public Class ChartGroup
             .Maximum = Double.NaN
             .Minimum = Double.NaN
             If min < 0 Then
-                .Minimum = Math.Ceiling(min / stepvalue) * stepvalue
+                .Minimum = Math.Floor(min / stepvalue) * stepvalue
             Else
                 ' Non-negative data always starts the axis at zero.
                 .Minimum = 0
