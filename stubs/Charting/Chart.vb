@@ -184,7 +184,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             Dim xMin, xMax As Double
             If categorical Then
                 xMin = 0.5
-                xMax = Math.Max(labels.Count, Series.Select(Function(s) s.Points.Count).DefaultIfEmpty(1).Max()) + 0.5
+                xMax = If(labels.Any(Function(l) l = ""), Series.Select(Function(s) s.Points.Count).DefaultIfEmpty(1).Max(), labels.Count) + 0.5
             ElseIf xs.Count > 0 Then
                 xMin = xs.Min() : xMax = xs.Max()
                 Dim pad As Double = If(xMax > xMin, (xMax - xMin) * 0.05, 1)
