@@ -42,11 +42,10 @@ Public Class FileManager
         aDialog.Filter = "TXT (*.txt)|*.txt"
         aDialog.FilterIndex = 1
         If (aDialog.ShowDialog() = Windows.Forms.DialogResult.OK) Then
-            _fileName = aDialog.FileName
             Dim fileid As Integer
             fileid = FreeFile()
             Try
-                FileOpen(fileid, _fileName, OpenMode.Output)
+                FileOpen(fileid, aDialog.FileName, OpenMode.Output)
                 PrintLine(fileid, Application.ProductName & " " & Application.ProductVersion)
                 PrintLine(fileid, "ID;ASSAY;ASSAYTYPE;SAMPLE;CT;AVERAGE;TYPE;QUANTITY;QUANTITY AVERAGE;QUANTITY STDDEV;" & _
                           "AVG Q. S.CONTROL;NORM.Q.;STDDEV NORM.Q.;OMIT")

@@ -99,13 +99,13 @@ Partial Public Class Form1
         Next
     End Sub
     ''' <summary>
-    ''' Reads the assay of the first selected cell in tbData, so it needs a selection there whenever
-    ''' tbSample has rows.
+    ''' Reads the assay of the current row of tbData, so it needs one there whenever tbSample has
+    ''' rows.
     ''' </summary>
     Private Sub updateUIAverageQuantity()
         Dim indiceRow As Integer = 0
         If tbSample.Rows.Count > 0 Then
-            Dim textoAssay As Object = tbData.Rows(tbData.SelectedCells(0).RowIndex).Cells(0).Value
+            Dim textoAssay As Object = tbData.CurrentRow.Cells(0).Value
             Dim hashHplate As Hashtable = HashAssay.Item(textoAssay)
             For Each drg As DataGridViewRow In tbSample.Rows
                 Dim textoSample As Object = tbSample.Rows(indiceRow).Cells(0).Value
@@ -123,7 +123,7 @@ Partial Public Class Form1
                                 If replica.Quantity = 0.0 Or Double.IsInfinity(replica.Quantity) Or Double.IsNaN(replica.Quantity) Then
                                     tbSample.Rows(indiceRow).Cells(5).Value = ""
                                 Else
-                                    tbSample.Rows(indiceRow).Cells(5).Value = CType(replica.Quantity, Double)
+                                    tbSample.Rows(indiceRow).Cells(5).Value = CStr(replica.Quantity)
                                 End If
 
                                 If replica.AverageQuantity = 0.0 Or Double.IsInfinity(replica.AverageQuantity) Or Double.IsNaN(replica.AverageQuantity) Then

@@ -125,7 +125,7 @@ Partial Public Class Form1
 
                                         'Quantity
                                         If Not sample.Quantity = 0 Then
-                                            tbSample.Rows.Item(nFilaSample).Cells(5).Value = sample.Quantity
+                                            tbSample.Rows.Item(nFilaSample).Cells(5).Value = CStr(sample.Quantity)
                                             tbSample.Rows.Item(nFilaSample).Cells(5).ReadOnly = False
                                         Else
                                             tbSample.Rows.Item(nFilaSample).Cells(5).ReadOnly = True
@@ -156,7 +156,7 @@ Partial Public Class Form1
                     tbSample.Sort(tbSample.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
 
                     'Updated info average
-                    updateCurrentAssayValues(tbData.SelectedCells(0).Value)
+                    updateCurrentAssayValues(assayName)
 
                     updateChart(Nothing)
                     Chart1.Titles.Item(0).Text = "Ct"

@@ -124,6 +124,7 @@ Partial Public Class Form1
             ' Only a Yes answer resets the interface. Any other answer keeps the current project.
             If ans = vbYes Then
                 initInterface()
+                filem = New FileManager
             End If
         Else
             initInterface()
@@ -342,6 +343,7 @@ Partial Public Class Form1
 
 
             Me.Chart1.Series("Standard").Points.Clear()
+            Me.Chart1.Series("Linear regression").Points.Clear()
             Me.Chart1.Series("Unknown").Points.Clear()
             Dim additive As String = Me.tbData.CurrentRow.Cells(0).Value
             With Me.Chart1

@@ -166,7 +166,7 @@ Partial Public Class Form1
 
                                 global_codigoid = global_codigoid + 1
 
-                                sampleAM.AddData(global_codigoid, ct, ct, 0, 0, False, ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
+                                sampleAM.AddData(global_codigoid, ct, ct, 0, 0, ct = "999", ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
 
                                 sampleTargetAM.Add(sampleAM)
                                 tablax.Add(targetname, sampleTargetAM)
@@ -200,7 +200,7 @@ Partial Public Class Form1
                             End If
 
                             global_codigoid = global_codigoid + 1
-                            sampleAM.AddData(global_codigoid, ct, ct, 0, 0, False, ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
+                            sampleAM.AddData(global_codigoid, ct, ct, 0, 0, ct = "999", ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
                             sampleTargetAM.Add(sampleAM)
                             hashassay_s.Add(targetname, sampleTargetAM)
 
@@ -419,7 +419,7 @@ Partial Public Class Form1
 
                                 global_codigoid = global_codigoid + 1
 
-                                sampleAM.AddData(global_codigoid, ct, ct, 0, 0, False, ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
+                                sampleAM.AddData(global_codigoid, ct, ct, 0, 0, ct = "999", ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
 
                                 sampleTargetAM.Add(sampleAM)
                                 tablax.Add(targetname, sampleTargetAM)
@@ -453,7 +453,7 @@ Partial Public Class Form1
                             End If
 
                             global_codigoid = global_codigoid + 1
-                            sampleAM.AddData(global_codigoid, ct, ct, 0, 0, False, ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
+                            sampleAM.AddData(global_codigoid, ct, ct, 0, 0, ct = "999", ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
                             sampleTargetAM.Add(sampleAM)
                             hashassay_s.Add(targetname, sampleTargetAM)
 
@@ -692,7 +692,7 @@ Partial Public Class Form1
 
         Dim sampleAM As New Sample
         global_codigoid = global_codigoid + 1
-        sampleAM.AddData(global_codigoid, ct, ct, 0, 0, False, ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
+        sampleAM.AddData(global_codigoid, ct, ct, 0, 0, ct = "999", ficheroin.Substring(ficheroin.LastIndexOf("\") + 1), "")
         If Not tablax.ContainsKey(targetname) Then
             tablax.Add(targetname, New ArrayList From {sampleAM})
             Exit Sub

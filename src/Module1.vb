@@ -497,8 +497,13 @@ Module Module1
         Dim promCiclos As Double
         Dim sXcX As Double
         Dim sYcY As Double
-        ' Fewer than two points returns the input list and an empty efficiency text.
-        If valx.Count <= 1 Then Return New Object() {valx, ""}
+        ' Fewer than two points empties the equation and R² labels and returns the input list and
+        ' an empty efficiency text.
+        If valx.Count <= 1 Then
+            Form1.txtChart.Text = ""
+            Form1.txtChartR2.Text = ""
+            Return New Object() {valx, ""}
+        End If
         For i = 0 To valx.Count - 1
             Dim valxx As Double = valx(i)
             Dim valyy As Double = valy(i)

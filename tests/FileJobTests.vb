@@ -43,6 +43,15 @@ Public Class FileJobTests
                 Assert.Equal(100.0, Replicates("ACTB", "Std3")(0).Quantity)
                 Assert.Equal("Control", Replicates("GAPDH", "S2")(2).group)
                 Assert.EndsWith("project.dag", frm.Text)
+
+                ' After New, Save asks for a name and the opened file stays as it was.
+                Dim saved As String = IO.File.ReadAllText(path)
+                Dim seen As New List(Of String)
+                Answer(Click("Yes"), Click("Cancel", seen))
+                frm.NewToolStripMenuItem.PerformClick()
+                frm.ToolStripButton3.PerformClick()
+                Assert.StartsWith("Save As", seen.Single())
+                Assert.Equal(saved, IO.File.ReadAllText(path))
             End Sub)
     End Sub
 
@@ -51,9 +60,18 @@ Public Class FileJobTests
         Run(Sub()
                 Dim frm As Form1 = WithExample()
                 Replicates("IL6", "S1")(0).Omit = True
+                Dim project As String = TempFile("exported.dag")
+                Answer(TypeIn(project, "Save"), Click("Ok"))
+                frm.SaveAsToolStripMenuItem.PerformClick()
                 Dim path As String = TempFile("results.txt")
                 Answer(TypeIn(path, "Save"))
                 frm.TxtToolStripMenuItem.PerformClick()
+
+                ' Save after the export writes the project, not the export.
+                IO.File.Delete(project)
+                Answer(Click("Ok"))
+                frm.ToolStripButton3.PerformClick()
+                Assert.Equal("24062012", IO.File.ReadAllLines(project)(1))
                 Dim lines As String() = IO.File.ReadAllLines(path)
                 Assert.StartsWith("Data Analysis Gene Expression", lines(0))
                 Assert.StartsWith("ID;ASSAY;ASSAYTYPE;SAMPLE;CT", lines(1))
@@ -67,16 +85,18 @@ Public Class FileJobTests
         Run(Sub()
                 Dim frm As Form1 = MainWindow()
                 Dim model As String = TempFile("model.txt")
+                Dim undetermined As String = TempFile("undetermined.txt", "ASSAY;SAMPLENAME;CT", "TP53;S2;999", "TP53;S2;29")
                 Answer(Sub(f)
                            Answer(TypeIn(model, "Save"), Click("Yes"))
                            Click("Download sample model")(f)
                            Answer(Click("Ok"))
-                           ImportForm("Import", model)(f)
+                           ImportForm("Import", model, undetermined)(f)
                        End Sub)
                 frm.GenericFileToolStripMenuItem.PerformClick()
                 Assert.Equal("ASSAY;SAMPLENAME;CT", IO.File.ReadAllLines(model)(0))
-                Assert.Equal({"GeneA", "GeneB"}, frm.tbData.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+                Assert.Equal({"GeneA", "GeneB", "TP53"}, frm.tbData.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
                 Assert.Equal(1, Replicates("GeneB", "Sample2").Count)
+                Assert.True(Replicates("TP53", "S2")(0).Omit)
                 Assert.Equal((24.31 + 24.45) / 2, Replicates("GeneA", "Sample1")(1).Average, 6)
             End Sub)
     End Sub
@@ -86,11 +106,12 @@ Public Class FileJobTests
         Run(Sub()
                 Dim frm As Form1 = MainWindow()
                 Dim row = Function(assay As String, target As String, ct As String) String.Join(";", Enumerable.Range(0, 23).Select(Function(i) If(i = 5, assay, If(i = 22, target, If(i = 11, ct, "x")))))
-                Dim path As String = TempFile("openarray.csv", "VersionInfo.ProductName;OpenArray", row("Hs1", "A", "21.5"), row("Hs1", "A", "22.5"), row("Hs2", "A", "30.1"))
+                Dim path As String = TempFile("openarray.csv", "VersionInfo.ProductName;OpenArray", row("Hs1", "A", "21.5"), row("Hs1", "A", "22.5"), row("Hs2", "A", "30.1"), row("Hs2", "B", "999"))
                 Answer(ImportForm("Import", path), Click("Ok"))
                 frm.OpenArrayRealTimeQPCRAnalysisSoftwareToolStripMenuItem.PerformClick()
                 Assert.Equal(22.0, Replicates("Hs1", "A")(0).Average, 6)
                 Assert.Equal(30.1, Replicates("Hs2", "A").Single().Ct, 6)
+                Assert.True(Replicates("Hs2", "B").Single().Omit)
             End Sub)
     End Sub
 
@@ -107,6 +128,9 @@ Public Class FileJobTests
                 Assert.Equal({20.5, 21.5}, Replicates("GAPDH", "S1").Select(Function(s) s.Ct))
                 Assert.Equal(21.0, Replicates("GAPDH", "S1")(0).Average, 6)
                 Assert.Equal({999.0, 25.25}, Replicates("IL8", "S2").Select(Function(s) s.Ct))
+                ShowAssay(frm, "IL8")
+                Dim kept As DataGridViewRow = frm.tbSample.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(Form1.posColumnaCt).Value) = "25.25")
+                Assert.Equal(25.25, CDbl(kept.Cells(Form1.posColumnaAverage).Value), 6)
             End Sub)
     End Sub
 
@@ -122,6 +146,7 @@ Public Class FileJobTests
                 frm.SDSTxtFileToolStripMenuItem.PerformClick()
                 Assert.Equal(18.3, Replicates("ACTB", "S1")(1).Average, 6)
                 Assert.Equal(999.0, Replicates("MYC", "S2").Single().Ct)
+                Assert.True(Replicates("MYC", "S2").Single().Omit)
             End Sub)
     End Sub
 

@@ -49,6 +49,16 @@ Public Class JobTests
                 Dim ntc As DataGridViewRow = frm.tbSample.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(1).Value) = "NTC")
                 Assert.Equal("Undetermined", ntc.Cells(Form1.posColumnaCt).Value)
                 Assert.True(CBool(ntc.Cells(Form1.posColumnaOmit).Value))
+                Dim s3 As DataGridViewRow = frm.tbSample.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "S3")
+                Assert.Equal(Replicates("IL6", "S3")(0).AverageQuantity, CDbl(s3.Cells(Form1.posColumnaQuantityAverage).Value), 6)
+
+                ' An assay with no standards left keeps no curve of the one shown before.
+                For Each std As String In {"Std1", "Std2", "Std3", "Std4", "Std5"}
+                    Replicates("TNF", std).ForEach(Sub(s) s.Omit = True)
+                Next
+                ShowAssay(frm, "TNF")
+                Assert.Empty(frm.Chart1.Series("Linear regression").Points)
+                Assert.Equal("", frm.txtChart.Text & frm.txtChartR2.Text)
             End Sub)
     End Sub
 
@@ -100,15 +110,16 @@ Public Class JobTests
                 frm.tbSample.CurrentCell = row.Cells(Form1.posColumnaQuantity)
                 frm.tbSample.BeginEdit(True)
                 frm.tbSample.EditingControl.Text = "250"
-                Validate(frm.tbSample, row.Cells(Form1.posColumnaQuantity))
+                frm.tbSample.EndEdit()
                 Assert.All(Replicates("GAPDH", "Std3"), Sub(s) Assert.Equal(250.0, s.Quantity))
 
+                ' Typed over a quantity the grid shows, as Return commits it.
                 Dim seen As New List(Of String)
                 Answer(Click("OK", seen))
                 frm.tbSample.CurrentCell = row.Cells(Form1.posColumnaQuantity)
                 frm.tbSample.BeginEdit(True)
                 frm.tbSample.EditingControl.Text = "abc"
-                Validate(frm.tbSample, row.Cells(Form1.posColumnaQuantity))
+                frm.tbSample.EndEdit()
                 Assert.Contains("Quantity Cell must be numeric: abc", seen.Single())
                 Assert.All(Replicates("ACTB", "Std3"), Sub(s) Assert.Equal(250.0, s.Quantity))
             End Sub)
@@ -175,6 +186,15 @@ Public Class JobTests
                 Assert.Empty(frm.Chart1.Series("Linear regression").Points)
                 frm.CheckBox1.Checked = True
                 Assert.Equal(15, frm.Chart1.Series("Linear regression").Points.Count)
+
+                ' Standards of one quantity level give no finite line, and the chart still paints.
+                For Each std As String In {"Std1", "Std2", "Std3", "Std4", "Std5"}
+                    Replicates("GAPDH", std).ForEach(Sub(s) s.Quantity = 1000)
+                Next
+                ShowAssay(frm, "GAPDH")
+                Using picture As New Drawing.Bitmap(frm.Chart1.Width, frm.Chart1.Height)
+                    frm.Chart1.DrawToBitmap(picture, New Drawing.Rectangle(0, 0, picture.Width, picture.Height))
+                End Using
             End Sub)
     End Sub
 

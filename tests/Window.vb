@@ -169,11 +169,13 @@ Public Module Window
         grid.EndEdit()
     End Sub
 
-    ''' <summary>Shows the assay of this name, as a click on its name in the assay grid does.</summary>
+    ''' <summary>Shows the assay of this name by a mouse click on its name in the assay grid.</summary>
     Public Sub ShowAssay(ByVal frm As Form1, ByVal assay As String)
         Dim row As DataGridViewRow = frm.tbData.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = assay)
-        frm.tbData.CurrentCell = row.Cells(0)
-        Raise(frm.tbData, "OnCellClick", New DataGridViewCellEventArgs(0, row.Index))
+        Dim cell As Drawing.Rectangle = frm.tbData.GetCellDisplayRectangle(0, row.Index, False)
+        Dim at As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
+        Raise(frm.tbData, "OnMouseDown", at)
+        Raise(frm.tbData, "OnMouseUp", at)
     End Sub
 
     ''' <summary>The replicates of a sample in an assay.</summary>

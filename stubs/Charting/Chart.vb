@@ -114,6 +114,10 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             Return magnitude
         End Function
 
+        Private Shared Function IsFinite(ByVal v As Double) As Boolean
+            Return Not Double.IsNaN(v) AndAlso Not Double.IsInfinity(v)
+        End Function
+
         Private Sub Render(ByVal g As Graphics, ByVal bounds As Rectangle)
             g.SmoothingMode = SmoothingMode.AntiAlias
             g.FillRectangle(New SolidBrush(BackColor), bounds)
@@ -171,12 +175,14 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                           If p.AxisLabel <> "" Then Return labels.IndexOf(p.AxisLabel) + 1
                           Return i + 1
                       End Function
+            ' A point is drawn and spans the axes only when it is not empty and both X and Y are finite.
+            Dim shown = Function(s As Series, i As Integer) Not s.Points(i).IsEmpty AndAlso IsFinite(xOf(s, i)) AndAlso IsFinite(s.Points(i).YValues(0))
 
             ' The ranges: the axes' own limits where set, else the data's, with the scale view on X.
             Dim xs As New List(Of Double), ys As New List(Of Double)
             For Each s As Series In Series
                 For i As Integer = 0 To s.Points.Count - 1
-                    If s.Points(i).IsEmpty Then Continue For
+                    If Not shown(s, i) Then Continue For
                     xs.Add(xOf(s, i))
                     ys.Add(s.Points(i).YValues(0))
                 Next
@@ -265,7 +271,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                 Dim last As PointF? = Nothing
                 For i As Integer = 0 To s.Points.Count - 1
                     Dim p As DataPoint = s.Points(i)
-                    If p.IsEmpty Then Continue For
+                    If Not shown(s, i) Then Continue For
                     Dim at As New PointF(px(xOf(s, i)), py(p.YValues(0)))
                     Select Case s.ChartType
                         Case SeriesChartType.Column
