@@ -6,8 +6,8 @@ Public Class FormGeneStability
         Dim error0 As Boolean = False
         If HashAssay.Count = 0 Then
             MsgBox("No data", MsgBoxStyle.Exclamation)
-            ' Return keeps the rest of init from running after the form closes.
-            Me.Close()
+            ' The form closes once Shown has finished; Return keeps the rest of init from running.
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
             Return
         End If
         valoresControl.Clear()

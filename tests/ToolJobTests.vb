@@ -32,6 +32,10 @@ Public Class ToolJobTests
     <Fact>
     Public Sub GeneStabilityShowsEqualMValuesForTwoControlsAndTheirCts()
         Run(Sub()
+                Dim seen As New List(Of String)
+                Answer(Click("OK", seen))
+                MainWindow().FindControlGenestabilityToolStripMenuItem.PerformClick()
+                Assert.Contains("No data", seen.Single())
                 Dim frm As Form1 = WithExample()
                 Dim values As New List(Of Double)
                 Dim lines As Integer = 0
