@@ -66,15 +66,16 @@ Public Class ChartData
 
                                 Dim q As Double = smpl.NormalizedQuantity
 
+                                ' modelog is the log combo index plus one: 1 linear, 2 log2, 3
+                                ' log10. The log comes before the finite check, so a zero or
+                                ' negative quantity is left out on a log scale.
+                                If modelog = 2 Then
+                                    q = Math.Log(q, 2)
+                                End If
+                                If modelog = 3 Then
+                                    q = Math.Log10(q)
+                                End If
                                 If Not Double.IsInfinity(q) And Not Double.IsNaN(q) Then
-                                    ' modelog is the log combo index plus one: 1 linear, 2 log2, 3
-                                    ' log10.
-                                    If modelog = 2 Then
-                                        q = Math.Log(q, 2)
-                                    End If
-                                    If modelog = 3 Then
-                                        q = Math.Log10(q)
-                                    End If
                                     TABLE.Rows.Add(assay, s, q)
                                     hasvalue = True
                                     Exit For
@@ -147,7 +148,7 @@ Public Class ChartData
             .Position.Y = 1
 
             .AxisX.ScrollBar.Enabled = True
-            .AxisX.ScaleView.SizeType = DateTimeIntervalType.Milliseconds
+            .AxisX.ScaleView.SizeType = DateTimeIntervalType.Number
             ' Shows 100 X positions at a time. Wider data is reached with the scrollbar.
             .AxisX.ScaleView.Size = 100
             ' Restores the scroll position that the handlers saved, so a rebuild keeps the current
@@ -272,6 +273,8 @@ Public Class ChartData
         ' Given an axis range (maximum minus minimum) and a the
         ' maximum number of steps, calculate a round number for the
         ' step size
+        ' A zero range, where every value is equal, gets a step of 1.
+        If range = 0 Then Return 1
         Dim tempStep = range / targetSteps
 
         ' Get the magnitude of the step size

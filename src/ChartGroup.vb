@@ -85,15 +85,16 @@ Public Class ChartGroup
                         Next
                     Next
                     Dim dmedia As Double = getMedia(media)
-                    If Not Double.IsInfinity(dmedia) Then
-
-                        ' modelog is the scale box index plus one: 1 Linear, 2 Log2, 3 Log10.
-                        If modelog = 2 Then
-                            dmedia = Math.Log(dmedia, 2)
-                        End If
-                        If modelog = 3 Then
-                            dmedia = Math.Log10(dmedia)
-                        End If
+                    ' modelog is the scale box index plus one: 1 Linear, 2 Log2, 3 Log10. The log
+                    ' comes before the check, so a mean of zero or below is left out on a log scale,
+                    ' and a group with no value in this assay (getMedia's -1) on any scale.
+                    If modelog = 2 Then
+                        dmedia = Math.Log(dmedia, 2)
+                    End If
+                    If modelog = 3 Then
+                        dmedia = Math.Log10(dmedia)
+                    End If
+                    If media.Count > 0 And Not Double.IsInfinity(dmedia) And Not Double.IsNaN(dmedia) Then
 
                         ' The sample column is always empty, so there is one row per group and
                         ' assay, and samplecount below is 1.
@@ -163,7 +164,7 @@ Public Class ChartGroup
 
 
         Chart1.ChartAreas(0).AxisX.ScrollBar.Enabled = True
-        Chart1.ChartAreas(0).AxisX.ScaleView.SizeType = DateTimeIntervalType.Milliseconds
+        Chart1.ChartAreas(0).AxisX.ScaleView.SizeType = DateTimeIntervalType.Number
         Chart1.ChartAreas(0).AxisX.ScaleView.Size = 100
         ' Restores the scroll position that a handler saved before the redraw.
         Chart1.ChartAreas(0).AxisX.ScaleView.Position = position
@@ -285,6 +286,8 @@ Public Class ChartGroup
     ''' </summary>
     Shared Function CalcStepSize _
        (ByVal range As Single, ByVal targetSteps As Single) As Single
+        ' A zero range, where every value is equal, gets a step of 1.
+        If range = 0 Then Return 1
         ' Calculate an initial guess at step size
         Dim tempStep As Single = range / targetSteps
 

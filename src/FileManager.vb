@@ -186,7 +186,7 @@ Public Class FileManager
                 Dim v As String
                 Dim thesamplename As String
                 While Not EOF(fileid)
-                    linea = LineInput(1)
+                    linea = LineInput(fileid)
                     ' The marker must be a whole line equal to _fileManagerVersion. A data line
                     ' read before it has been seen ends the read with the invalid-version message.
                     If linea = _fileManagerVersion Then
@@ -242,7 +242,7 @@ Public Class FileManager
                                 If contents.Length >= 9 Then
                                     omit = contents(8)
                                 Else
-                                    omit = ""
+                                    omit = False
                                 End If
                                 Dim fileimported As String
                                 If contents.Length >= 10 Then
@@ -282,7 +282,7 @@ Public Class FileManager
                                 End If
                                 ' Under a sample name already present, an undetermined Ct (999) is
                                 ' dropped. Under a new name, or as the first sample of a new
-                                ' assay, it is kept.
+                                ' assay, it is kept, omitted.
                                 If collectionsample.ContainsKey(thesamplename) Then
                                     hashsamples = collectionsample(thesamplename)
                                     'We include only determinated values!!
@@ -308,7 +308,7 @@ Public Class FileManager
                                     End If
                                 Else
                                     global_codigoid += 1
-                                    theSample.AddData(global_codigoid, v, numbercycles, typeexperim, quantity, omit, fileimported, theGroup)
+                                    theSample.AddData(global_codigoid, v, numbercycles, typeexperim, quantity, omit Or v = "999", fileimported, theGroup)
                                     hashsamples.Add(theSample)
                                     collectionsample.Add(thesamplename, hashsamples)
                                 End If
@@ -349,7 +349,7 @@ Public Class FileManager
                                 If contents.Length >= 9 Then
                                     omit = contents(8)
                                 Else
-                                    omit = ""
+                                    omit = False
                                 End If
                                 Dim fileimported As String
                                 If contents.Length >= 10 Then
@@ -382,7 +382,7 @@ Public Class FileManager
                                     v = 999
                                 End If
                                 'the code id is created automatically, it cant be geted from the file!! 
-                                theSample.AddData(global_codigoid, v, numbercycles, typeexperim, CDbl(quantity), omit, fileimported, theGroup)
+                                theSample.AddData(global_codigoid, v, numbercycles, typeexperim, CDbl(quantity), omit Or v = "999", fileimported, theGroup)
                                 hashsamples.Add(theSample)
                                 cts.Add(thesamplename, hashsamples)
                                 ' From here on, further lines with the same assay name take the

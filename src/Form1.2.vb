@@ -140,7 +140,7 @@ Partial Public Class Form1
                                     tbSample.Rows(indiceRow).Cells(7).Value = CType(replica.QuantityStddev, Double)
                                 End If
 
-                                If replica.AritmeticalAverageCtSelectedControl <> 0.0 Or Double.IsInfinity(replica.AritmeticalAverageCtSelectedControl) Or Double.IsNaN(replica.AritmeticalAverageCtSelectedControl) Then
+                                If replica.AritmeticalAverageCtSelectedControl <> 0.0 And Not Double.IsInfinity(replica.AritmeticalAverageCtSelectedControl) And Not Double.IsNaN(replica.AritmeticalAverageCtSelectedControl) Then
                                     tbSample.Rows(indiceRow).Cells(8).Value = CType(replica.AritmeticalAverageCtSelectedControl, Double)
                                 Else
                                     tbSample.Rows(indiceRow).Cells(8).Value = ""

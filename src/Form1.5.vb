@@ -295,7 +295,7 @@ Partial Public Class Form1
                     If dataSplit.Length >= 9 Then
                         omit = dataSplit(8)
                     Else
-                        omit = ""
+                        omit = False
                     End If
                     If dataSplit.Length >= posColumnaNormalizedQuantityStandardDeviation Then
                         input_quantity = dataSplit(9)
@@ -330,7 +330,7 @@ Partial Public Class Form1
                     End If
 
                     ' Marks wells with no amplification so that later replicates of an existing
-                    ' sample are dropped.
+                    ' sample are dropped, and a first one is stored omitted.
                     If CT = "Undetermined" Then
                         CT = "999"
                     End If
@@ -361,7 +361,7 @@ Partial Public Class Form1
                         'PARA CUANDO ES EL PRIMER GEN PARA DICHO ENSAYO EN EL FICHERO
                     Else
                         global_codigoid = global_codigoid + 1
-                        newsample.AddData(global_codigoid, CT, average, type, quantity, omit, input_quantity, group)
+                        newsample.AddData(global_codigoid, CT, average, type, quantity, omit Or CT = "999", input_quantity, group)
                         ArrayDataGen.Add(newsample)
                         StHashAssay.Add(genId, ArrayDataGen)
                     End If
@@ -403,7 +403,7 @@ Partial Public Class Form1
                     If dataSplit.Length >= 9 Then
                         omit = dataSplit(8)
                     Else
-                        omit = ""
+                        omit = False
                     End If
                     If dataSplit.Length >= posColumnaNormalizedQuantityStandardDeviation Then
                         input_quantity = dataSplit(9)

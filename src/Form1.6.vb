@@ -47,7 +47,7 @@ Partial Public Class Form1
                 Do While Not EOF(fichero)
 
 
-                    valores = LineInput(1)
+                    valores = LineInput(fichero)
 
                     If readingAssay = False Then
 
@@ -143,14 +143,15 @@ Partial Public Class Form1
                                     Dim Average = 0.0
 
                                     For Each sampleA As Sample In sampleTargetAM
-                                        Average = Average + sampleA.Average
+                                        If Not sampleA.Omit Then Average = Average + sampleA.Average
                                     Next
 
                                     ' Each earlier replicate already holds the mean written on the
                                     ' previous pass, so summing n-1 copies of it with the new
                                     ' entry and dividing by n gives the mean over all n
-                                    ' replicates. For example, 24.5, 24.5 and 26 give 25.
-                                    Average = Average / sampleTargetAM.Count
+                                    ' replicates. For example, 24.5, 24.5 and 26 give 25. An
+                                    ' omitted (undetermined) first entry is not counted.
+                                    Average = Average / sampleTargetAM.Cast(Of Sample).Count(Function(sampleA) Not sampleA.Omit)
 
                                     For Each sampleA As Sample In sampleTargetAM
                                         ' Every replicate of the target is set to the same mean,
@@ -318,7 +319,7 @@ Partial Public Class Form1
 
                 Do While Not EOF(fichero)
 
-                    valores = LineInput(1)
+                    valores = LineInput(fichero)
 
                     'the first row must be the header
                     If detectProduct = False Then
@@ -400,13 +401,13 @@ Partial Public Class Form1
                                     Dim Average = 0.0
 
                                     For Each sampleA As Sample In sampleTargetAM
-                                        Average = Average + sampleA.Average
+                                        If Not sampleA.Omit Then Average = Average + sampleA.Average
                                     Next
 
                                     ' The same running mean as in the generic import. Each earlier
                                     ' replicate holds the previous mean, so the result is the mean
-                                    ' over every replicate in the list.
-                                    Average = Average / sampleTargetAM.Count
+                                    ' over every replicate in the list that is not omitted.
+                                    Average = Average / sampleTargetAM.Cast(Of Sample).Count(Function(sampleA) Not sampleA.Omit)
 
                                     For Each sampleA As Sample In sampleTargetAM
                                         sampleA.Average = Average
@@ -550,15 +551,19 @@ Partial Public Class Form1
         Catch ex As Exception
             ' If anything in the Try block fails, the manual is written to the current working
             ' directory instead and opened from there.
-            Dim Pdf = My.Resources.User_Manual_v1
-            Using Exe As New IO.FileStream("usermanual.pdf", IO.FileMode.Create)
+            Try
+                Dim Pdf = My.Resources.User_Manual_v1
+                Using Exe As New IO.FileStream("usermanual.pdf", IO.FileMode.Create)
 
-                Exe.Write(Pdf, 0, Pdf.Length)
+                    Exe.Write(Pdf, 0, Pdf.Length)
 
-            End Using
+                End Using
 
 
-            Process.Start("usermanual.pdf")
+                Process.Start("usermanual.pdf")
+            Catch ex2 As Exception
+                MsgBox(ex2.Message, MsgBoxStyle.Exclamation)
+            End Try
         End Try
 
     End Sub
@@ -702,9 +707,9 @@ Partial Public Class Form1
         sampleTargetAM.Add(sampleAM)
         Dim Average = 0.0
         For Each sampleA As Sample In sampleTargetAM
-            Average = Average + sampleA.Average
+            If Not sampleA.Omit Then Average = Average + sampleA.Average
         Next
-        Average = Average / sampleTargetAM.Count
+        Average = Average / sampleTargetAM.Cast(Of Sample).Count(Function(sampleA) Not sampleA.Omit)
         For Each sampleA As Sample In sampleTargetAM
             sampleA.Average = Average
         Next

@@ -50,9 +50,9 @@ Public Class FormCVGene
     End Sub
     Private Sub cbo_assay_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbo_assay.SelectedValueChanged
         ' Index 0 is the blank entry added at load; it stays first under Sorted because an empty
-        ' string sorts before any assay name.
-        If cbo_assay.SelectedIndex = 0 Then Exit Sub
+        ' string sorts before any assay name. Choosing it leaves the grid empty.
         tblCV.Rows.Clear()
+        If cbo_assay.SelectedIndex = 0 Then Exit Sub
         Dim assayName As String = cbo_assay.SelectedItem.ToString
         Dim tabAssay As Hashtable = HashAssay.Item(assayName)
         For Each samplename As String In tabAssay.Keys

@@ -86,8 +86,10 @@ Public Class FormGeneStability
                 Dim listavalCT As New ArrayList
                 Dim listavalCT2 As New ArrayList
                 ' Samples are paired by name across the two genes. Both lists are filled in the
-                ' same key order, so index i refers to the same sample in each.
+                ' same key order, and a sample with a different count of kept values in the two
+                ' genes returns 0, so index i refers to the same sample in each.
                 For Each key1 As String In HashAssay(key).keys
+                    Dim difference As Integer = listavalCT.Count - listavalCT2.Count
 
                     Dim listasample1 As ArrayList = var(key1)
                     Dim listasample2 As ArrayList = HashAssay(key).item(key1)
@@ -105,14 +107,15 @@ Public Class FormGeneStability
                             End If
                         Next
                     End If
+                    If listavalCT.Count - listavalCT2.Count <> difference Then Return 0
 
 
                 Next
                 listavalCT2 = getControlGeneStabilityMeasureNormArrayList(listavalCT2)
                 listavalCT = getControlGeneStabilityMeasureNormArrayList(listavalCT)
 
-                ' A count mismatch returns 0, and init reads a 0 M-value as the "different number
-                ' of samples" error.
+                ' A count mismatch returns 0, here or per sample above, and init reads a 0 M-value
+                ' as the "different number of samples" error.
                 If listavalCT2.Count <> listavalCT.Count Then
                     Return 0
                 End If

@@ -20,8 +20,8 @@ Public Class FormImportFluigdim
                 Dim existe As Boolean = False
                 For Each key As Object In lista.Keys
                     Dim path As String = lista.Item(key)
-                    ' A file is skipped when its full path already appears inside a stored path.
-                    If path.IndexOf(fichero) > -1 Then
+                    ' A file is skipped when its full path is already stored.
+                    If path = fichero Then
                         existe = True
                     End If
                 Next
@@ -52,10 +52,12 @@ Public Class FormImportFluigdim
             lista.Remove(CInt(cod))
 
             Dim newlista As Hashtable = New Hashtable()
-            ' Keys are renumbered from 1 so shown numbers and keys stay contiguous; removing 2
-            ' from 1, 2, 3 leaves 1, 2.
+            ' Keys are renumbered from 1 in their sorted order so shown numbers and keys stay
+            ' contiguous; removing 2 from 1, 2, 3 leaves 1, 2.
             contador = 0
-            For Each key As String In lista.Keys
+            Dim claves As New ArrayList(lista.Keys)
+            claves.Sort()
+            For Each key As String In claves
                 Dim path As String = lista(CInt(key))
                 contador = contador + 1
                 newlista.Add(contador, path)
@@ -99,7 +101,9 @@ Public Class FormImportFluigdim
             If (e.Index Mod 2 = 0) Then
 
             Else
-                e.Graphics.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#d7e7f0")), e.Bounds)
+                Using tint As New SolidBrush(ColorTranslator.FromHtml("#d7e7f0"))
+                    e.Graphics.FillRectangle(tint, e.Bounds)
+                End Using
             End If
         End If
 

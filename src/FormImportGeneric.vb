@@ -22,9 +22,8 @@ Public Class FormImportGeneric
 
                 Dim existe As Boolean = False
                 For Each obj In lista.Keys
-                    ' Duplicate check is a substring match, so a chosen path is skipped when it
-                    ' appears anywhere inside an already listed path.
-                    If CType(lista(obj), String).IndexOf(archivo) > -1 Then
+                    ' A chosen path is skipped when it is already listed.
+                    If CType(lista(obj), String) = archivo Then
                         existe = True
                     End If
                 Next
@@ -50,10 +49,12 @@ Public Class FormImportGeneric
             filesImport.Items.Clear()
             lista.Remove(CInt(index))
             Dim temp As New Hashtable
-            ' Renumber from 1 so shown numbers and keys stay equal; removing 2 from keys 1, 2, 3
-            ' leaves 1, 2, and contador ends at 2 for later additions.
+            ' Renumber from 1 in sorted key order so shown numbers and keys stay equal; removing 2
+            ' from keys 1, 2, 3 leaves 1, 2, and contador ends at 2 for later additions.
             contador = 0
-            For Each obj In lista.Keys
+            Dim claves As New ArrayList(lista.Keys)
+            claves.Sort()
+            For Each obj In claves
                 Dim file As String = lista(CInt(obj))
                 contador += 1
                 temp.Add(contador, file)
@@ -87,7 +88,9 @@ Public Class FormImportGeneric
             e.Graphics.FillRectangle(Brushes.LightGreen, e.Bounds)
         ElseIf e.Index Mod 2 = 0 Then
         Else
-            e.Graphics.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#d7e7f0")), e.Bounds)
+            Using tint As New SolidBrush(ColorTranslator.FromHtml("#d7e7f0"))
+                e.Graphics.FillRectangle(tint, e.Bounds)
+            End Using
         End If
         Using SolidBrushItem As Brush = New SolidBrush(e.ForeColor)
             e.Graphics.DrawString(filesImport.GetItemText(filesImport.Items(e.Index)), e.Font, SolidBrushItem, e.Bounds)

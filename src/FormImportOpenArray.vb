@@ -23,7 +23,7 @@ Public Class FormImportOpenArray
 
                 For Each k In lista.Keys
                     Dim y As String = lista(k)
-                    If y.IndexOf(sf) > -1 Then
+                    If y = sf Then
                         existe = True
                     End If
                 Next
@@ -116,7 +116,9 @@ Public Class FormImportOpenArray
             ' Even rows keep the background painted by DrawBackground.
             If (c = 0) Then
             Else
-                e.Graphics.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#d7e7f0")), e.Bounds)
+                Using tint As New SolidBrush(ColorTranslator.FromHtml("#d7e7f0"))
+                    e.Graphics.FillRectangle(tint, e.Bounds)
+                End Using
             End If
         End If
 
@@ -145,7 +147,7 @@ Public Class FormImportOpenArray
 
         Catch ex As Exception
             MsgBoxUtil.HackMessageBox({"Yes", "No", "Cancel"})
-            MsgBox("File imported!", MsgBoxStyle.Information)
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 End Class

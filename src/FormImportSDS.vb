@@ -27,9 +27,9 @@ Public Class FormImportSDS
                 For Each nn In lista.Keys
                     Dim vvv2 As String = lista(nn)
 
-                    ' Any listed path that contains the selected path counts as a match, so that
-                    ' file is skipped.
-                    If vvv2.IndexOf(file) > -1 Then
+                    ' A listed path equal to the selected path counts as a match, so that file is
+                    ' skipped.
+                    If vvv2 = file Then
                         valida = True
                     End If
 
@@ -54,13 +54,15 @@ Public Class FormImportSDS
             Dim selected As String = Me.filesImport.SelectedItem.ToString
             Dim iselected As String = Trim(selected.Split("-")(0))
 
-            ' Entries are renumbered from 1 in the Hashtable's enumeration order; removing 2 of 1,
-            ' 2, 3 leaves two entries numbered 1 and 2.
+            ' Entries are renumbered from 1 in their sorted order; removing 2 of 1, 2, 3 leaves
+            ' two entries numbered 1 and 2.
             Me.filesImport.Items.Clear()
             Me.lista.Remove(CInt(iselected))
             Dim newlist As New Hashtable
             contador = 0
-            For Each nn In lista.Keys
+            Dim claves As New ArrayList(lista.Keys)
+            claves.Sort()
+            For Each nn In claves
                 Dim vvv1 As String = nn
                 Dim vvv2 As String = lista(CInt(vvv1))
                 contador = contador + 1
@@ -98,7 +100,9 @@ Public Class FormImportSDS
             ' Even rows keep the background from DrawBackground; odd rows are tinted.
             If (e.Index Mod 2 = 0) Then
             Else
-                e.Graphics.FillRectangle(New SolidBrush(ColorTranslator.FromHtml("#d7e7f0")), e.Bounds)
+                Using tint As New SolidBrush(ColorTranslator.FromHtml("#d7e7f0"))
+                    e.Graphics.FillRectangle(tint, e.Bounds)
+                End Using
             End If
         End If
 

@@ -35,8 +35,8 @@ Module Module1
     End Sub
 
     Sub getSelectedControls()
-        For Each key As String In HashAssayPropierties
-            If key = "Selected Control" Then selectedcontrols.Add(key)
+        For Each key As String In HashAssayPropierties.Keys
+            If CType(HashAssayPropierties(key), AssayProperties).type = "Selected Control" Then selectedcontrols.Add(key)
         Next
     End Sub
 
@@ -97,10 +97,10 @@ Module Module1
             Dim currentlist As Hashtable = CType(HashAssay(selectedcontrol), Hashtable)
             For Each sampleKey As String In currentlist.Keys
                 Dim currentsample_list As ArrayList = CType(currentlist(sampleKey), ArrayList)
-                ' Only the first replicate under the matching sample key in each control is read,
-                ' whatever its type or Omit flag.
+                ' Only the first non-omitted Unknown replicate under the matching sample key in
+                ' each control is read, as for the normalisation mean.
                 For Each currentsample As Sample In currentsample_list
-                    If sampleKey = keysample Then
+                    If sampleKey = keysample And currentsample.Type = "Unknown" And Not currentsample.Omit Then
                         sumadendo += (currentsample.QuantityStddev) ^ 2
                         totalonsumtorium += currentsample.AverageQuantity
                         Exit For
@@ -270,9 +270,9 @@ Module Module1
             Next
         Next
 
-        ' With fewer than two points the fit is skipped and rLineQ/rLineX keep the previous fit,
-        ' which may belong to another assay.
-        If listaEstandares.Count <= 1 Then Exit Sub
+        ' With fewer than two points there is no fit: rLineQ/rLineX are cleared, so no other
+        ' assay's fit is used for this one's unknowns.
+        If listaEstandares.Count <= 1 Then rLineQ = 0 : rLineX = 0 : Exit Sub
         Dim numreplic = listaEstandares.Count
 
         For i = 0 To listaEstandares.Count - 1

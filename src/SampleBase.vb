@@ -2,7 +2,7 @@ Public Class SampleBase
     'Nome da amostra
     Protected colSampleName As String
     'lista de genes
-    Protected lista As ArrayList
+    Protected lista As New ArrayList
 #Region "Construtores"
     ''' <summary>
     ''' Construtor vazio
@@ -30,8 +30,7 @@ Public Class SampleBase
     ''' <param name="sampleitem">Objeto Sample</param>
     ''' <returns>Boolean, true se adicionado corretamente</returns>
     Public Function AddSample(ByVal sampleitem As Sample)
-        ' This class never creates lista. A subclass must assign it before AddSample is called, or
-        ' Add throws. The result is always True.
+        ' The result is always True.
         Me.lista.Add(sampleitem)
         Return True
     End Function

@@ -27,6 +27,7 @@ Public Class ShowProgress : Implements IDisposable
     Public Sub Dispose() Implements IDisposable.Dispose
         ' BeginInvoke returns at once. The form closes later, on its own thread.
         mProgress.BeginInvoke(New MethodInvoker(AddressOf dlgClose))
+        mInterlock.Close()
     End Sub
     ' Delegado para atualizar a barra de progresso
     Private Delegate Sub UpdateProgressDelegate(ByVal pct As Integer)
@@ -70,7 +71,7 @@ Public Class ShowProgress : Implements IDisposable
     'Necessário para colocar a barra de progresso em primeiro plano
     Private Declare Function EnableWindow Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal enabled As Boolean) As Boolean
     Private Declare Function SetWindowLongPtr32 Lib "user32.dll" Alias "SetWindowLongW" (ByVal hWnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As IntPtr) As IntPtr
-    Private Declare Function SetWindowLongPtr64 Lib "user32.dll" Alias "SetWindowLongW" (ByVal hWnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As IntPtr) As IntPtr
+    Private Declare Function SetWindowLongPtr64 Lib "user32.dll" Alias "SetWindowLongPtrW" (ByVal hWnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As IntPtr) As IntPtr
 
     Public Shared Function SetWindowLong(ByVal hWnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As IntPtr) As IntPtr
         If IntPtr.Size = 4 Then

@@ -157,7 +157,7 @@ Public Class TextFade
         Else
             ' The count stays below Steps here, so each channel lies between the two colours and
             ' within 0 to 255, and alpha is 255.
-            _FadedControl.ForeColor = New SolidBrush(Color.FromArgb(CInt(Me.OriginalForeColor.R + (Me.FadeCount * Me.RedMultiplier)), CInt(Me.OriginalForeColor.G + (Me.FadeCount * Me.GreenMultiplier)), CInt(Me.OriginalForeColor.B + (Me.FadeCount * Me.BlueMultiplier)))).Color
+            _FadedControl.ForeColor = Color.FromArgb(CInt(Me.OriginalForeColor.R + (Me.FadeCount * Me.RedMultiplier)), CInt(Me.OriginalForeColor.G + (Me.FadeCount * Me.GreenMultiplier)), CInt(Me.OriginalForeColor.B + (Me.FadeCount * Me.BlueMultiplier)))
         End If
     End Sub
 

@@ -56,6 +56,22 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
+    Public Sub OpeningAProjectReadsAShortRowAndLeavesAFirstUndeterminedWellOutOfTheAverage()
+        Run(Sub()
+                Dim frm As Form1 = MainWindow()
+                Dim path As String = TempFile("short.dag", "Data Analysis Gene Expression 1.0.0.0", "24062012", "", "ID;ASSAY;ASSAYTYPE;SAMPLE;CT;AVERAGE;TYPE;QUANTITY;OMIT;FILEIMPORTED;GROUP",
+                    "1;UND;Target;S1;Undetermined;0;Unknown;0;False;plate1.csv;", "1;UND;Target;S1;25;25;Unknown;0;False;plate1.csv;", "1;UND;Target;S1;26;26;Unknown;0;False;plate1.csv;",
+                    "1;UND;Target;S2;Undetermined;0;Unknown;0;False;plate1.csv;", "1;UND;Target;S2;28;28;Unknown;0;False;plate1.csv;", "1;UND;Target;S3;27;27;Unknown;0")
+                Answer(TypeIn(path, "Open"))
+                frm.OpenProjectToolStripMenuItem.PerformClick()
+                Assert.Equal(27.0, Replicates("UND", "S3").Single().Ct)
+                Assert.Equal(25.5, Replicates("UND", "S1")(1).Average, 6)
+                Assert.Equal(28.0, Replicates("UND", "S2")(1).Average, 6)
+                Assert.True(Replicates("UND", "S2")(0).Omit)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ExportWritesOneLinePerKeptUnknownWell()
         Run(Sub()
                 Dim frm As Form1 = WithExample()
@@ -97,6 +113,7 @@ Public Class FileJobTests
                 Assert.Equal({"GeneA", "GeneB", "TP53"}, frm.tbData.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
                 Assert.Equal(1, Replicates("GeneB", "Sample2").Count)
                 Assert.True(Replicates("TP53", "S2")(0).Omit)
+                Assert.Equal(29.0, Replicates("TP53", "S2")(1).Average, 6)
                 Assert.Equal((24.31 + 24.45) / 2, Replicates("GeneA", "Sample1")(1).Average, 6)
             End Sub)
     End Sub
@@ -106,12 +123,13 @@ Public Class FileJobTests
         Run(Sub()
                 Dim frm As Form1 = MainWindow()
                 Dim row = Function(assay As String, target As String, ct As String) String.Join(";", Enumerable.Range(0, 23).Select(Function(i) If(i = 5, assay, If(i = 22, target, If(i = 11, ct, "x")))))
-                Dim path As String = TempFile("openarray.csv", "VersionInfo.ProductName;OpenArray", row("Hs1", "A", "21.5"), row("Hs1", "A", "22.5"), row("Hs2", "A", "30.1"), row("Hs2", "B", "999"))
+                Dim path As String = TempFile("openarray.csv", "VersionInfo.ProductName;OpenArray", row("Hs1", "A", "21.5"), row("Hs1", "A", "22.5"), row("Hs2", "A", "30.1"), row("Hs2", "B", "999"), row("Hs2", "B", "31"))
                 Answer(ImportForm("Import", path), Click("Ok"))
                 frm.OpenArrayRealTimeQPCRAnalysisSoftwareToolStripMenuItem.PerformClick()
                 Assert.Equal(22.0, Replicates("Hs1", "A")(0).Average, 6)
                 Assert.Equal(30.1, Replicates("Hs2", "A").Single().Ct, 6)
-                Assert.True(Replicates("Hs2", "B").Single().Omit)
+                Assert.True(Replicates("Hs2", "B")(0).Omit)
+                Assert.Equal(31.0, Replicates("Hs2", "B")(1).Average, 6)
             End Sub)
     End Sub
 
@@ -128,6 +146,7 @@ Public Class FileJobTests
                 Assert.Equal({20.5, 21.5}, Replicates("GAPDH", "S1").Select(Function(s) s.Ct))
                 Assert.Equal(21.0, Replicates("GAPDH", "S1")(0).Average, 6)
                 Assert.Equal({999.0, 25.25}, Replicates("IL8", "S2").Select(Function(s) s.Ct))
+                Assert.Equal(25.25, Replicates("IL8", "S2")(1).Average, 6)
                 ShowAssay(frm, "IL8")
                 Dim kept As DataGridViewRow = frm.tbSample.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(Form1.posColumnaCt).Value) = "25.25")
                 Assert.Equal(25.25, CDbl(kept.Cells(Form1.posColumnaAverage).Value), 6)

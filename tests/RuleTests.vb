@@ -42,20 +42,19 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub WithFewerThanTwoStandardsTheLastFitStaysAndNoFitLeavesQuantities()
+    Public Sub WithFewerThanTwoStandardsThereIsNoFitAndUnknownsKeepTheirQuantities()
         Run(Sub()
                 Dim unknown As Sample = Well(25, "Unknown", 7)
                 Assays(Assay("One", "Target", New Dictionary(Of String, Sample()) From {{"Std1", {Well(20, "Standard", 1000)}}, {"U", {unknown}}}))
+                ' The fit of another assay is not used for this one.
                 rLineQ = 30
                 rLineX = -3
-                getRLineXQ("One")
-                Assert.Equal(30.0, rLineQ)
-                Assert.Equal(-3.0, rLineX)
+                getQuantiyForCurrentUnknownSamples("One")
+                Assert.Equal(0.0, rLineQ)
+                Assert.Equal(0.0, rLineX)
+                Assert.Equal(7.0, unknown.Quantity)
                 Dim line As Object() = regresionLine(New ArrayList From {3.0}, New ArrayList From {20.0})
                 Assert.Equal("", line(1))
-                rLineQ = 0
-                Assert.Equal(0, regresionLineUnknowSample(unknown))
-                Assert.Equal(7.0, unknown.Quantity)
             End Sub)
     End Sub
 
@@ -137,7 +136,11 @@ Public Class RuleTests
                 Dim c2 As Sample = Well(21, "Unknown", 0)
                 c2.AverageQuantity = 6
                 c2.QuantityStddev = 0.4
-                Assays(Assay("C1", "Selected Control", New Dictionary(Of String, Sample()) From {{"S", {c1}}}),
+                ' An omitted control replicate ahead of the kept one is passed over.
+                Dim omitted As Sample = Well(30, "Unknown", 0, True)
+                omitted.AverageQuantity = 50
+                omitted.QuantityStddev = 9
+                Assays(Assay("C1", "Selected Control", New Dictionary(Of String, Sample()) From {{"S", {omitted, c1}}}),
                        Assay("C2", "Selected Control", New Dictionary(Of String, Sample()) From {{"S", {c2}}}),
                        Assay("T", "Target", New Dictionary(Of String, Sample()) From {{"S", {sample}}}))
                 Assert.Equal(0.1625, CDbl(getNormalizedQuantityStddev("S", sample)), 9)

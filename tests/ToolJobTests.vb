@@ -49,6 +49,19 @@ Public Class ToolJobTests
                 Assert.True(values(0) > 0)
                 Assert.Equal(values(0), values(1), 9)
                 Assert.Equal(2, lines)
+
+                ' Equal totals of kept wells, but one fewer in S1 for ACTB and in S2 for GAPDH.
+                Replicates("ACTB", "S1")(0).Omit = True
+                Replicates("GAPDH", "S2")(0).Omit = True
+                seen.Clear()
+                values.Clear()
+                Answer(Click("OK", seen), Sub(f)
+                                              values.Add(CDbl(CType(f, FormGeneStability).tbData.Rows(0).Cells("ACTB").Value))
+                                              f.Close()
+                                          End Sub)
+                frm.FindControlGenestabilityToolStripMenuItem.PerformClick()
+                Assert.Contains("number of samples is different", seen.Single())
+                Assert.Equal(0.0, values.Single())
             End Sub)
     End Sub
 
@@ -105,6 +118,38 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
+    Public Sub TheNqChartLeavesOutWhatALogCannotTakeAndDrawsEqualValues()
+        Run(Sub()
+                Dim frm As Form1 = WithExample()
+                ' A target with no standards has no curve of its own, so its unknowns keep quantity 0.
+                Dim und As New Hashtable
+                For Each name As String In {"S1", "S2"}
+                    Dim well As New Sample
+                    well.AddData(0, 25, 25, "Unknown", 0, False, "plate1.csv", "")
+                    und.Add(name, New ArrayList From {well})
+                Next
+                HashAssay.Add("UND", und)
+                HashAssayPropierties.Add("UND", New AssayProperties With {.type = "Target"})
+                Dim logLabels, linear As String()
+                Answer(Sub(f)
+                           Dim chart As ChartData = CType(f, ChartData)
+                           chart.cmbModeLog.SelectedIndex = 2
+                           logLabels = chart.Chart1.Series.SelectMany(Function(s) s.Points).Select(Function(p) p.AxisLabel).Distinct().ToArray()
+                           ' Only UND left: every value is 0.
+                           CType(HashAssayPropierties("IL6"), AssayProperties).type = "Selected Control"
+                           CType(HashAssayPropierties("TNF"), AssayProperties).type = "Selected Control"
+                           chart.cmbModeLog.SelectedIndex = 0
+                           linear = chart.Chart1.Series.SelectMany(Function(s) s.Points).Select(Function(p) p.AxisLabel & "=" & p.YValues(0)).ToArray()
+                           f.Close()
+                       End Sub)
+                frm.DToolStripMenuItem.PerformClick()
+                Assert.Equal(0.0, Replicates("UND", "S1")(0).Quantity)
+                Assert.Equal({"IL6", "TNF"}, logLabels.OrderBy(Function(l) l))
+                Assert.Equal({"UND=0", "UND=0"}, linear)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheNqChartByGroupDrawsOneSeriesPerGroupAndSaysWhenThereAreNone()
         Run(Sub()
                 Dim frm As Form1 = WithExample()
@@ -115,6 +160,21 @@ Public Class ToolJobTests
                        End Sub)
                 frm.NQPlotByGroupToolStripMenuItem.PerformClick()
                 Assert.Equal({"Control", "Treated"}, groups.OrderBy(Function(g) g))
+
+                ' One group and one target give one value, so the value range is zero.
+                CType(HashAssayPropierties("TNF"), AssayProperties).type = "Selected Control"
+                For Each replicas As ArrayList In CType(HashAssay("IL6"), Hashtable).Values
+                    For Each s As Sample In replicas
+                        If s.group <> "" Then s.group = "Control"
+                    Next
+                Next
+                Dim points As Integer
+                Answer(Sub(f)
+                           points = CType(f, ChartGroup).Chart1.Series.Single().Points.Count
+                           f.Close()
+                       End Sub)
+                frm.NQPlotByGroupToolStripMenuItem.PerformClick()
+                Assert.Equal(1, points)
 
                 For Each assay As Hashtable In HashAssay.Values
                     For Each replicas As ArrayList In assay.Values
