@@ -1,9 +1,7 @@
 Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.Math
-Imports DataAnaysisGeneExpression.LinearRegression
 Imports System.Globalization
 Imports System.Threading
-Imports DataAnaysisGeneExpression.CoeficientOfVariation
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
