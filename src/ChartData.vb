@@ -22,7 +22,7 @@ Public Class ChartData
     ''' Setting the combos here fires their handlers, but both already match mode and modelog, so
     ''' they do not rebuild the chart a second time.
     ''' </summary>
-    Private Sub test_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ChartData_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         cmbMode.SelectedIndex = mode
         cmbModeLog.SelectedIndex = 0
         updateAll(Form1)

@@ -10,7 +10,7 @@ Public Class ChartGroup
 
 #Region "Form Actions"
 
-    Private Sub test_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ChartGroup_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Both indices match the starting values of mode and modelog, so their change handlers
         ' exit early and the chart is drawn only once, by initData below.

@@ -473,7 +473,7 @@ Partial Public Class Form1
 
     End Function
 
-    Private Sub Button2_Click_1(sender As System.Object, e As System.EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
         ComparationGeneByQuantity()
     End Sub
 

@@ -255,7 +255,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub DataGridView1_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles tbSample.DataError
+    Private Sub tbSample_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles tbSample.DataError
         If e.Context = DataGridViewDataErrorContexts.Commit Then
 
 

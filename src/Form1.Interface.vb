@@ -206,7 +206,7 @@ nextRow:
     ''' <summary>
     ''' Values are recalculated before the chart is redrawn, so the chart shows the new results.
     ''' </summary>
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         updateAll(Me)
         updateChart(Nothing)
     End Sub

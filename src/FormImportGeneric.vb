@@ -74,7 +74,7 @@ Public Class FormImportGeneric
         Me.Close()
     End Sub
 
-    Private Sub FormImportFluigdim_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FormImportGeneric_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     End Sub
 
     Private Sub filesImport_DrawItem(sender As Object, e As System.Windows.Forms.DrawItemEventArgs) Handles filesImport.DrawItem

@@ -96,7 +96,7 @@ Public Class FormImportOpenArray
         Me.Close()
     End Sub
 
-    Private Sub FormImportFluigdim_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormImportOpenArray_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 

@@ -85,7 +85,7 @@ Public Class FormImportSDS
         Me.Close()
     End Sub
 
-    Private Sub FormImportFluigdim_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormImportSDS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
