@@ -408,7 +408,7 @@ Public Class FileManager
                 updateSelectedControls()
                 ' Rows were added in file order; sorting by assay name puts them in a stable
                 ' order.
-                Form1.tbData.Sort(Form1.tbData.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+                Form1.tbData.Sort(Form1.tbData.Columns(Form1.posColumnaAssayName), System.ComponentModel.ListSortDirection.Ascending)
                 'At beginning second control icon must be disabled
                 Form1.loadBoxAssay()
                 Form1.Text = My.Application.Info.ProductName & " - " & String.Format("Version {0}", My.Application.Info.Version.ToString) & " - " & Path.GetFileName(aFileDialog.FileName)

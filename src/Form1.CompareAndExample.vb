@@ -297,12 +297,12 @@ Partial Public Class Form1
                     Else
                         omit = False
                     End If
-                    If dataSplit.Length >= posColumnaNormalizedQuantityStandardDeviation Then
+                    If dataSplit.Length >= 10 Then
                         input_quantity = dataSplit(9)
                     Else
                         input_quantity = ""
                     End If
-                    If dataSplit.Length >= posColumnaGroup Then
+                    If dataSplit.Length >= 11 Then
                         group = dataSplit(10)
                     Else
                         group = ""
@@ -405,12 +405,12 @@ Partial Public Class Form1
                     Else
                         omit = False
                     End If
-                    If dataSplit.Length >= posColumnaNormalizedQuantityStandardDeviation Then
+                    If dataSplit.Length >= 10 Then
                         input_quantity = dataSplit(9)
                     Else
                         input_quantity = ""
                     End If
-                    If dataSplit.Length >= posColumnaGroup Then
+                    If dataSplit.Length >= 11 Then
                         group = dataSplit(10)
                     Else
                         group = ""
@@ -459,7 +459,7 @@ Partial Public Class Form1
         Next
 
         ' Sorts the grid by assay name ascending before the combo boxes are filled.
-        tbData.Sort(tbData.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+        tbData.Sort(tbData.Columns(posColumnaAssayName), System.ComponentModel.ListSortDirection.Ascending)
         loadBoxAssay()
         filem = New FileManager
     End Sub

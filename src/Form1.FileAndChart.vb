@@ -23,19 +23,19 @@ Partial Public Class Form1
         If row >= 0 Then
 
             Dim assay As String = tbData.SelectedCells.Item(0).Value
-            Dim sample_name As String = tbSample.Rows.Item(row).Cells(1).Value
-            Dim type As String = tbSample.Rows.Item(row).Cells(2).Value
-            Dim ID As Integer = tbSample.Rows.Item(row).Cells(0).Value
+            Dim sample_name As String = tbSample.Rows.Item(row).Cells(posColumnaSampleName).Value
+            Dim type As String = tbSample.Rows.Item(row).Cells(posColumnaCt).Value
+            Dim ID As Integer = tbSample.Rows.Item(row).Cells(posColumnaId).Value
 
 
-            ' Undetermined samples cannot be omitted. Column 5 is locked and the handler returns
-            ' before any recalculation.
+            ' Undetermined samples cannot be omitted. The quantity cell is locked and the handler
+            ' returns before any recalculation.
             If type.CompareTo("Undetermined") = 0 Then
-                tbSample.Rows(row).Cells(5).ReadOnly = True
+                tbSample.Rows(row).Cells(posColumnaQuantity).ReadOnly = True
                 Exit Sub
             End If
 
-            ' Only the Omit column and column 4 trigger a recalculation. Clicks in other columns
+            ' Only the Omit and type columns trigger a recalculation. Clicks in other columns
             ' do nothing.
             Select Case col
                 Case posColumnaOmit 'omit
@@ -79,7 +79,7 @@ Partial Public Class Form1
                     updateUIAverageQuantity()
                     updateChart(Nothing)
 
-                Case 4 'denominate as standard
+                Case posColumnaType 'denominate as standard
                     MODULE1.updateCurrentAssayValues(assay)
                     updateUIAverage(sample_name)
                     updateUIAverageQuantity()
@@ -137,9 +137,9 @@ Partial Public Class Form1
         Dim state As Boolean = False
         Dim newname As String = InputBox("New name?")
         If newname = "" Then Exit Sub
-        Dim assay As String = Me.tbData.CurrentRow.Cells(0).Value
-        Dim sampleName As String = Me.tbSample.CurrentRow.Cells(1).Value
-        Dim ID As Integer = Me.tbSample.CurrentRow.Cells(0).Value
+        Dim assay As String = Me.tbData.CurrentRow.Cells(posColumnaAssayName).Value
+        Dim sampleName As String = Me.tbSample.CurrentRow.Cells(posColumnaSampleName).Value
+        Dim ID As Integer = Me.tbSample.CurrentRow.Cells(posColumnaId).Value
 
         ' The duplicate check looks across every assay, not just the current one, so a warning
         ' appears even when the name is only used elsewhere.
@@ -345,7 +345,7 @@ Partial Public Class Form1
             Me.Chart1.Series("Standard").Points.Clear()
             Me.Chart1.Series("Linear regression").Points.Clear()
             Me.Chart1.Series("Unknown").Points.Clear()
-            Dim additive As String = Me.tbData.CurrentRow.Cells(0).Value
+            Dim additive As String = Me.tbData.CurrentRow.Cells(posColumnaAssayName).Value
             With Me.Chart1
                 '--reset chart
                 Me.Chart1.ChartAreas.Item("ChartArea1").Area3DStyle.Enable3D = False

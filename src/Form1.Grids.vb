@@ -11,9 +11,9 @@ Partial Public Class Form1
         Dim nColumna As Integer = e.ColumnIndex
         If (nFila > -1) Then
             Select Case (nColumna)
-                Case 1
-                    Dim AssayName As Object = tbData.Rows.Item(nFila).Cells(0).Value
-                    Dim Type As Object = tbData.Rows.Item(nFila).Cells(1).Value
+                Case posColumnaAssayType
+                    Dim AssayName As Object = tbData.Rows.Item(nFila).Cells(posColumnaAssayName).Value
+                    Dim Type As Object = tbData.Rows.Item(nFila).Cells(posColumnaAssayType).Value
                     ' The assay name must be a key in HashAssayPropierties. A missing key returns
                     ' Nothing and the assignment below throws.
                     Dim AssayPro As AssayProperties = HashAssayPropierties.Item(AssayName)
@@ -47,7 +47,7 @@ Partial Public Class Form1
 
     Private Sub tbData_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles tbData.EditingControlShowing
         Try
-            If tbData.CurrentCell.ColumnIndex = 1 Then
+            If tbData.CurrentCell.ColumnIndex = posColumnaAssayType Then
                 Dim combo As ComboBox = TryCast(e.Control, ComboBox)
                 ' The grid reuses one editing ComboBox across cells, so the handler is removed
                 ' before it is added. Without this, each cell entry would stack another
@@ -83,14 +83,14 @@ Partial Public Class Form1
     End Sub
     Private Sub tbData_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles tbData.CellClick
         Select Case (e.ColumnIndex)
-            Case 0
+            Case posColumnaAssayName
                 tbSample.Enabled = True
                 tbSample.Rows.Clear()
                 If tbData.RowCount > 0 Then
                     rLineQ = 0
                     rLineX = 0
                     Dim nFila As Integer = tbData.CurrentRow.Index
-                    Dim assayName As String = tbData.Rows.Item(nFila).Cells(0).Value
+                    Dim assayName As String = tbData.Rows.Item(nFila).Cells(posColumnaAssayName).Value
                     ' HashAssay maps an assay name to a Hashtable of control name to an ArrayList
                     ' of Sample. Controls with an empty name are skipped below.
                     Dim hashcontrol As Hashtable = CType(HashAssay.Item(assayName), Hashtable)
@@ -102,46 +102,46 @@ Partial Public Class Form1
                                 tbSample.Rows.Add()
                                 Dim nFilaSample As Integer = tbSample.Rows.Count - 1
                                 If nFilaSample > -1 Then
-                                    tbSample.Rows.Item(nFilaSample).Cells(0).Value = sample.Id
-                                    tbSample.Rows.Item(nFilaSample).Cells(1).Value = control
+                                    tbSample.Rows.Item(nFilaSample).Cells(posColumnaId).Value = sample.Id
+                                    tbSample.Rows.Item(nFilaSample).Cells(posColumnaSampleName).Value = control
 
                                     ' A Ct of 999 is shown as "Undetermined". Such a sample is
                                     ' forced to Omit = True and its quantity cell is locked.
                                     If sample.Ct = 999 Then
-                                        tbSample.Rows.Item(nFilaSample).Cells(2).Value = "Undetermined"
+                                        tbSample.Rows.Item(nFilaSample).Cells(posColumnaCt).Value = "Undetermined"
                                         sample.Omit = True
                                         tbSample.Rows.Item(nFilaSample).Cells(posColumnaOmit).Value = sample.Omit
-                                        tbSample.Rows.Item(nFilaSample).Cells(5).ReadOnly = True
+                                        tbSample.Rows.Item(nFilaSample).Cells(posColumnaQuantity).ReadOnly = True
 
                                     Else
-                                        tbSample.Rows.Item(nFilaSample).Cells(2).Value = sample.Ct
-                                        tbSample.Rows.Item(nFilaSample).Cells(3).Value = sample.Average
+                                        tbSample.Rows.Item(nFilaSample).Cells(posColumnaCt).Value = sample.Ct
+                                        tbSample.Rows.Item(nFilaSample).Cells(posColumnaAverage).Value = sample.Average
 
                                         ' An average of 0 leaves the cell empty rather than
                                         ' showing 0.
                                         If sample.AritmeticalAverageCtSelectedControl <> 0 Then
-                                            tbSample.Rows.Item(nFilaSample).Cells(8).Value = sample.AritmeticalAverageCtSelectedControl
+                                            tbSample.Rows.Item(nFilaSample).Cells(posColumnaAritmeticalAverageCtSelectedControl).Value = sample.AritmeticalAverageCtSelectedControl
                                         End If
 
                                         'Quantity
                                         If Not sample.Quantity = 0 Then
-                                            tbSample.Rows.Item(nFilaSample).Cells(5).Value = CStr(sample.Quantity)
-                                            tbSample.Rows.Item(nFilaSample).Cells(5).ReadOnly = False
+                                            tbSample.Rows.Item(nFilaSample).Cells(posColumnaQuantity).Value = CStr(sample.Quantity)
+                                            tbSample.Rows.Item(nFilaSample).Cells(posColumnaQuantity).ReadOnly = False
                                         Else
-                                            tbSample.Rows.Item(nFilaSample).Cells(5).ReadOnly = True
+                                            tbSample.Rows.Item(nFilaSample).Cells(posColumnaQuantity).ReadOnly = True
                                         End If
                                         tbSample.Rows.Item(nFilaSample).Cells(posColumnaOmit).Value = sample.Omit
                                     End If
 
-                                    Dim CellcomboTypesSample As DataGridViewComboBoxCell = tbSample.Rows(nFilaSample).Cells(4)
+                                    Dim CellcomboTypesSample As DataGridViewComboBoxCell = tbSample.Rows(nFilaSample).Cells(posColumnaType)
                                     Dim indexType As Object = getIndexType(sample.Type)
                                     ' The type at combo index 1 keeps the quantity cell editable
                                     ' even when its quantity is 0.
                                     If indexType > -1 Then
                                         If indexType = 1 Then
-                                            tbSample.Rows.Item(nFilaSample).Cells(5).ReadOnly = False
+                                            tbSample.Rows.Item(nFilaSample).Cells(posColumnaQuantity).ReadOnly = False
                                         End If
-                                        tbSample.Rows.Item(nFilaSample).Cells(4).Value = CellcomboTypesSample.Items(indexType)
+                                        tbSample.Rows.Item(nFilaSample).Cells(posColumnaType).Value = CellcomboTypesSample.Items(indexType)
                                     End If
 
                                     tbSample.Rows.Item(nFilaSample).Cells(posColumnaGroup).Value = sample.group
@@ -153,7 +153,7 @@ Partial Public Class Form1
                     Next
                     ' Rows are added in hashtable order, which is unspecified, so they are sorted
                     ' by control to keep samples of one control together.
-                    tbSample.Sort(tbSample.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
+                    tbSample.Sort(tbSample.Columns(posColumnaSampleName), System.ComponentModel.ListSortDirection.Ascending)
 
                     'Updated info average
                     updateCurrentAssayValues(assayName)
@@ -177,7 +177,7 @@ Partial Public Class Form1
             Dim htSampleHitTestInfo As DataGridView.HitTestInfo = tbSample.HitTest(e.X, e.Y)
             ' The menu opens only over control column cells. That cell is selected first so the
             ' menu acts on the clicked row.
-            If (htSampleHitTestInfo.Type = DataGridViewHitTestType.Cell And htSampleHitTestInfo.ColumnIndex = 1) Then
+            If (htSampleHitTestInfo.Type = DataGridViewHitTestType.Cell And htSampleHitTestInfo.ColumnIndex = posColumnaSampleName) Then
                 tbSample.Rows(htSampleHitTestInfo.RowIndex).Cells(htSampleHitTestInfo.ColumnIndex).Selected = True
                 tbSampleContextMenu.Show(tbSample, New Point(e.X, e.Y))
             End If
@@ -187,7 +187,7 @@ Partial Public Class Form1
         If (e.RowIndex = -1) Then
             Exit Sub
         Else
-            If e.ColumnIndex = 4 Then
+            If e.ColumnIndex = posColumnaType Then
                 tbSample.BeginEdit(True)
                 If TypeOf tbSample.EditingControl Is DataGridViewComboBoxEditingControl Then
                     Dim comboBox1 As DataGridViewComboBoxEditingControl = DirectCast(Me.tbSample.EditingControl, DataGridViewComboBoxEditingControl)
@@ -203,7 +203,7 @@ Partial Public Class Form1
     Private Sub tbSample_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles tbSample.EditingControlShowing
 
 
-        If tbSample.CurrentCell.ColumnIndex = 4 Then
+        If tbSample.CurrentCell.ColumnIndex = posColumnaType Then
             If TypeOf e.Control Is ComboBox Then
                 Dim cbo As ComboBox = DirectCast(e.Control, ComboBox)
                 If cbo IsNot Nothing Then
@@ -214,7 +214,7 @@ Partial Public Class Form1
                 End If
 
                 Select Case (True)
-                    Case tbSample.CurrentCell.ColumnIndex = 1 AndAlso TypeOf e.Control Is ComboBox
+                    Case tbSample.CurrentCell.ColumnIndex = posColumnaSampleName AndAlso TypeOf e.Control Is ComboBox
                         Dim cmb As ComboBox = DirectCast(e.Control, ComboBox)
                         cmb.DropDownStyle = ComboBoxStyle.DropDown
                         cmb = Nothing
@@ -227,7 +227,7 @@ Partial Public Class Form1
         If tbSample.CurrentCell.ColumnIndex = posColumnaGroup Then
             ' Groups can be edited only on Unknown rows. Every other type makes the group cell
             ' read-only.
-            If tbSample.CurrentRow.Cells(4).Value = "Unknown" Then
+            If tbSample.CurrentRow.Cells(posColumnaType).Value = "Unknown" Then
                 tbSample.CurrentRow.Cells(posColumnaGroup).ReadOnly = False
                 Dim combo As ComboBox = TryCast(e.Control, ComboBox)
                 If combo IsNot Nothing Then
@@ -290,11 +290,11 @@ Partial Public Class Form1
         ' DataGridViewCellValidatingEventArgs has no public constructor, so its (column, row,
         ' formatted value) constructor is found by reflection. This lets a combo selection run the
         ' validating logic at once instead of waiting for the user to leave the cell. The empty
-        ' formatted value is harmless because the column 4 branch reads the combo text.
+        ' formatted value is harmless because the type column branch reads the combo text.
         constr6 = GetType(DataGridViewCellValidatingEventArgs).GetConstructor(System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic, Nothing, New System.Type() {GetType(Integer), GetType(Integer), GetType(Object)}, Nothing)
         Dim e1 As DataGridViewCellValidatingEventArgs
 
-        If tbSample.CurrentCell.ColumnIndex = 4 Then
+        If tbSample.CurrentCell.ColumnIndex = posColumnaType Then
 
             ' Column and row are passed in that order to match the constructor signature found
             ' above.
@@ -307,7 +307,7 @@ Partial Public Class Form1
 
     Private Sub tbSample_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles tbSample.CellValidating
         Select Case (e.ColumnIndex)
-            Case 4
+            Case posColumnaType
                 If (TypeOf CType(sender, DataGridView).EditingControl Is DataGridViewComboBoxEditingControl) Then
                     Dim cmb As DataGridViewComboBoxEditingControl = DirectCast(CType(sender, DataGridView).EditingControl, DataGridViewComboBoxEditingControl)
                     If Not IsNothing(cmb) Then
@@ -329,9 +329,9 @@ Partial Public Class Form1
                         ' new type.
                         dgvSample.CurrentCell.Value = FormattedValue
 
-                        Dim assay As String = tbData.CurrentRow.Cells(0).Value
-                        Dim idSearch As Integer = CInt(tbSample.Rows(e.RowIndex).Cells(0).Value)
-                        Dim control As Object = tbSample.Rows(e.RowIndex).Cells(1).Value
+                        Dim assay As String = tbData.CurrentRow.Cells(posColumnaAssayName).Value
+                        Dim idSearch As Integer = CInt(tbSample.Rows(e.RowIndex).Cells(posColumnaId).Value)
+                        Dim control As Object = tbSample.Rows(e.RowIndex).Cells(posColumnaSampleName).Value
                         setType(assay, FormattedValue, idSearch)
 
                         ' Setting Standard unlocks the quantity. A numeric quantity is stored on
@@ -341,20 +341,20 @@ Partial Public Class Form1
                             Case "Standard"
                                 Dim hashcontrol As Object = HashAssay.Item(assay)
                                 Dim listSample As Object = hashcontrol.Item(control)
-                                Dim id As Object = tbSample.Rows(e.RowIndex).Cells(0).Value
+                                Dim id As Object = tbSample.Rows(e.RowIndex).Cells(posColumnaId).Value
 
 
-                                tbSample.Rows(e.RowIndex).Cells(5).ReadOnly = False 'Quantity
+                                tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).ReadOnly = False 'Quantity
                                 For Each sample As Sample In listSample
                                     If sample.Id = id Then
-                                        sample.Type = tbSample.Rows(e.RowIndex).Cells(4).Value
-                                        If Not CStr(tbSample.Rows(e.RowIndex).Cells(5).Value) = "" Then
-                                            If IsNumeric(tbSample.Rows(e.RowIndex).Cells(5).Value) Then
-                                                sample.Quantity = CDbl(CStr(tbSample.Rows(e.RowIndex).Cells(5).Value))
-                                                sample.Type = tbSample.Rows(e.RowIndex).Cells(4).Value
+                                        sample.Type = tbSample.Rows(e.RowIndex).Cells(posColumnaType).Value
+                                        If Not CStr(tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value) = "" Then
+                                            If IsNumeric(tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value) Then
+                                                sample.Quantity = CDbl(CStr(tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value))
+                                                sample.Type = tbSample.Rows(e.RowIndex).Cells(posColumnaType).Value
                                             Else
-                                                MsgBox("Quantity Cell must be numeric: " & tbSample.Rows(e.RowIndex).Cells(5).Value)
-                                                tbSample.Rows(e.RowIndex).Cells(5).Value = ""
+                                                MsgBox("Quantity Cell must be numeric: " & tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value)
+                                                tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value = ""
                                             End If
                                         Else
 
@@ -367,7 +367,7 @@ Partial Public Class Form1
 
                             Case "Unknown"
 
-                                Dim ctSample As String = tbSample.Rows(e.RowIndex).Cells(2).Value
+                                Dim ctSample As String = tbSample.Rows(e.RowIndex).Cells(posColumnaCt).Value
                                 ' Undetermined rows are left out of the MagicCell update when set
                                 ' to Unknown.
                                 If Not ctSample.CompareTo("Undetermined") = 0 Then
@@ -376,7 +376,7 @@ Partial Public Class Form1
 
                             ' Any other type locks the quantity and passes 0 to MagicCell.
                             Case Else
-                                tbSample.Rows(e.RowIndex).Cells(5).ReadOnly = True
+                                tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).ReadOnly = True
                                 MagicCell(assay, control, FormattedValue, 0)
 
 
@@ -387,10 +387,10 @@ Partial Public Class Form1
                         For Each assayselected As String In getSelectedControlList() 'Lista de assay controls seleccionados
                             updateCurrentAssayValues(assayselected)
                         Next
-                        updateCurrentAssayValues(tbData.CurrentRow.Cells(0).Value)
+                        updateCurrentAssayValues(tbData.CurrentRow.Cells(posColumnaAssayName).Value)
                         updateChart(Nothing)
 
-                        updateUIAverage(tbSample.Rows(e.RowIndex).Cells(1).Value)
+                        updateUIAverage(tbSample.Rows(e.RowIndex).Cells(posColumnaSampleName).Value)
                         updateUIAverageQuantity()
 
                     End If
@@ -399,8 +399,8 @@ Partial Public Class Form1
 
             ' While validating, the typed quantity is still only in the editing textbox. It is
             ' copied into the cell so the Value read below sees it.
-            Case 5
-                If tbSample.Rows(e.RowIndex).Cells(4).Value = ("Standard") Then
+            Case posColumnaQuantity
+                If tbSample.Rows(e.RowIndex).Cells(posColumnaType).Value = ("Standard") Then
                     If (TypeOf CType(sender, DataGridView).EditingControl Is DataGridViewTextBoxEditingControl) Then
                         Dim textbox As DataGridViewTextBoxEditingControl = DirectCast(CType(sender, DataGridView).EditingControl, DataGridViewTextBoxEditingControl)
                         If Not IsNothing(textbox) Then
@@ -412,14 +412,14 @@ Partial Public Class Form1
 
 
                     Dim noAssay As String = tbData.SelectedCells(0).Value
-                    Dim idSearch As Integer = CInt(tbSample.Rows(e.RowIndex).Cells(0).Value)
-                    Dim control As Object = tbSample.Rows(e.RowIndex).Cells(1).Value
+                    Dim idSearch As Integer = CInt(tbSample.Rows(e.RowIndex).Cells(posColumnaId).Value)
+                    Dim control As Object = tbSample.Rows(e.RowIndex).Cells(posColumnaSampleName).Value
                     Dim hashcontrol As Object = HashAssay.Item(noAssay)
                     Dim listSample As Object = hashcontrol.Item(control)
-                    Dim id As Object = tbSample.Rows(e.RowIndex).Cells(0).Value
-                    Dim valueQuantity As Object = tbSample.Rows(e.RowIndex).Cells(5).Value
+                    Dim id As Object = tbSample.Rows(e.RowIndex).Cells(posColumnaId).Value
+                    Dim valueQuantity As Object = tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value
 
-                    tbSample.Rows(e.RowIndex).Cells(5).ReadOnly = False 'Quantity
+                    tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).ReadOnly = False 'Quantity
 
                     For Each sample As Sample In listSample
                         If sample.Id = id Then
@@ -428,8 +428,8 @@ Partial Public Class Form1
                                     sample.Quantity = CDbl(valueQuantity)
                                     MagicCell(noAssay, control, sample.Type, CDbl(valueQuantity))
                                 Else
-                                    MsgBox("Quantity Cell must be numeric: " & tbSample.Rows(e.RowIndex).Cells(5).Value)
-                                    tbSample.Rows(e.RowIndex).Cells(5).Value = ""
+                                    MsgBox("Quantity Cell must be numeric: " & tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value)
+                                    tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value = ""
                                 End If
                             Else
 
@@ -442,21 +442,21 @@ Partial Public Class Form1
                 ' The recalculation runs for every quantity edit, not only Standard rows.
                 updateCurrentAssayValues(tbData.SelectedCells(0).Value)
                 updateChart(Nothing)
-                updateUIAverage(tbSample.Rows(e.RowIndex).Cells(1).Value)
+                updateUIAverage(tbSample.Rows(e.RowIndex).Cells(posColumnaSampleName).Value)
                 updateUIAverageQuantity()
 
-            ' Column 11 is posColumnaGroup. A group change applies only to Unknown rows, and it is
-            ' copied to every sample in every assay whose control name equals this row's control.
-            Case 11
+            ' A group change applies only to Unknown rows, and it is copied to every sample in every
+            ' assay whose control name equals this row's control.
+            Case posColumnaGroup
                 Dim cbo As DataGridViewComboBoxCell = sender.CurrentCell
                 Dim FormattedValue As Object = e.FormattedValue
                 If True Then 'todo el código SELECT
 
 
-                    If Not tbSample.CurrentRow.Cells(4).Value = "Unknown" Then
+                    If Not tbSample.CurrentRow.Cells(posColumnaType).Value = "Unknown" Then
                         Exit Sub
                     End If
-                    Dim assayControl As String = tbSample.CurrentRow.Cells(1).Value
+                    Dim assayControl As String = tbSample.CurrentRow.Cells(posColumnaSampleName).Value
                     For Each key As String In HashAssay.Keys
                         Dim hashControl As Hashtable = HashAssay.Item(key)
                         For Each control As String In hashControl.Keys
@@ -468,7 +468,7 @@ Partial Public Class Form1
                         Next
                     Next
                     For Each line As DataGridViewRow In tbSample.Rows
-                        If line.Cells(1).Value = assayControl Then
+                        If line.Cells(posColumnaSampleName).Value = assayControl Then
                             Dim cboCell As DataGridViewComboBoxCell = CType(line.Cells(posColumnaGroup), DataGridViewComboBoxCell)
                             ' A group typed into the DropDown combo is not yet in the cell's
                             ' items. It is added to listgroupstr and to the column's items, which

@@ -243,7 +243,7 @@ Partial Public Class Form1
         ' Sorting and refreshing the assay list happen once, after all selected files, and only if
         ' at least one file passed its header check.
         If fileImported Then
-            tbData.Sort(tbData.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+            tbData.Sort(tbData.Columns(posColumnaAssayName), System.ComponentModel.ListSortDirection.Ascending)
             loadBoxAssay()
 
             MsgBoxUtil.HackMessageBox(New String() {"Ok"})
@@ -346,7 +346,7 @@ Partial Public Class Form1
                         Dim sampletarget As New ArrayList
 
                         ' OpenArray rows take the assay from column 5, the target from column 22
-                        ' and the Ct from column posColumnaGroup. A line with fewer than 23 fields
+                        ' and the Ct from column 11. A line with fewer than 23 fields
                         ' throws and ends this file's import in the Catch block.
                         assayname = targets(5)
 
@@ -361,7 +361,7 @@ Partial Public Class Form1
 
                             targetname = targets(22)
 
-                            ct = targets(Form1.posColumnaGroup)
+                            ct = targets(11)
 
 
                             Dim delimited_sample = ""
@@ -436,7 +436,7 @@ Partial Public Class Form1
 
                             targetname = targets(22)
 
-                            ct = targets(Form1.posColumnaGroup)
+                            ct = targets(11)
 
 
                             Dim delimited_sample = ""
@@ -494,7 +494,7 @@ Partial Public Class Form1
         Next
 
         If fileImported Then
-            tbData.Sort(tbData.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+            tbData.Sort(tbData.Columns(posColumnaAssayName), System.ComponentModel.ListSortDirection.Ascending)
             loadBoxAssay()
 
             MsgBoxUtil.HackMessageBox(New String() {"Ok"})
@@ -629,7 +629,7 @@ Partial Public Class Form1
         Next
 
         If fileImported Then
-            tbData.Sort(tbData.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+            tbData.Sort(tbData.Columns(posColumnaAssayName), System.ComponentModel.ListSortDirection.Ascending)
             loadBoxAssay()
 
             MsgBoxUtil.HackMessageBox(New String() {"Ok"})

@@ -10,7 +10,7 @@ Partial Public Class Form1
         ' The culture is set first so that all later parsing and display of numbers use the chosen
         ' decimal separator.
         updateCulture()
-        tbSample.Columns(0).Visible = False
+        tbSample.Columns(posColumnaId).Visible = False
         CheckBox1.Checked = True
         Me.Text = My.Application.Info.ProductName
 
@@ -57,16 +57,16 @@ Partial Public Class Form1
     ''' whatever read-only state they already had.
     ''' </summary>
     Public Sub setEditableCellQuantity(ByVal indexrow)
-        Dim type As String = tbSample.Rows(indexrow).Cells(4).Value
-        Dim control As String = tbSample.Rows(indexrow).Cells(2).Value
+        Dim type As String = tbSample.Rows(indexrow).Cells(posColumnaType).Value
+        Dim control As String = tbSample.Rows(indexrow).Cells(posColumnaCt).Value
         If (control.CompareTo("Undetermined") = 0) Then
             Return
         End If
         Select Case type
             Case "Standard"
-                tbSample.Rows(indexrow).Cells(5).ReadOnly = False
+                tbSample.Rows(indexrow).Cells(posColumnaQuantity).ReadOnly = False
             Case Else
-                tbSample.Rows(indexrow).Cells(5).ReadOnly = True
+                tbSample.Rows(indexrow).Cells(posColumnaQuantity).ReadOnly = True
         End Select
     End Sub
 
@@ -78,18 +78,18 @@ Partial Public Class Form1
         Dim indiceRow As Integer = 0
         Dim type1 As String = sampleItem.Type
         For Each dtgCombo As DataGridViewRow In tbSample.Rows
-            If tbSample.Rows(indiceRow).Cells(0).Value = sampleItem.Id Then
+            If tbSample.Rows(indiceRow).Cells(posColumnaId).Value = sampleItem.Id Then
                 ' A zero quantity is shown as an empty cell rather than 0.
                 If sampleItem.Quantity = 0.0 Then
-                    tbSample.Rows(indiceRow).Cells(5).Value = ""
+                    tbSample.Rows(indiceRow).Cells(posColumnaQuantity).Value = ""
                 Else
-                    tbSample.Rows(indiceRow).Cells(5).Value = CStr(sampleItem.Quantity)
+                    tbSample.Rows(indiceRow).Cells(posColumnaQuantity).Value = CStr(sampleItem.Quantity)
                 End If
 
-                Dim combo As DataGridViewComboBoxCell = tbSample.Rows(indiceRow).Cells(4)
+                Dim combo As DataGridViewComboBoxCell = tbSample.Rows(indiceRow).Cells(posColumnaType)
                 ' The type combo is set from its own item list through getIndexType, so that index
                 ' must follow the order of the combo's items.
-                tbSample.Rows(indiceRow).Cells(4).Value = combo.Items(getIndexType(type1))
+                tbSample.Rows(indiceRow).Cells(posColumnaType).Value = combo.Items(getIndexType(type1))
 
                 setEditableCellQuantity(indiceRow)
             End If
@@ -103,10 +103,10 @@ Partial Public Class Form1
     Private Sub updateUIAverageQuantity()
         Dim indiceRow As Integer = 0
         If tbSample.Rows.Count > 0 Then
-            Dim textoAssay As Object = tbData.CurrentRow.Cells(0).Value
+            Dim textoAssay As Object = tbData.CurrentRow.Cells(posColumnaAssayName).Value
             Dim hashHplate As Hashtable = HashAssay.Item(textoAssay)
             For Each drg As DataGridViewRow In tbSample.Rows
-                Dim textoSample As Object = tbSample.Rows(indiceRow).Cells(0).Value
+                Dim textoSample As Object = tbSample.Rows(indiceRow).Cells(posColumnaId).Value
 
                 For Each keyassay As String In hashHplate.Keys
                     Dim lstReplicas As Object = hashHplate.Item(keyassay)
@@ -119,35 +119,35 @@ Partial Public Class Form1
                         Else
                             If replica.Id = textoSample Then
                                 If replica.Quantity = 0.0 Or Double.IsInfinity(replica.Quantity) Or Double.IsNaN(replica.Quantity) Then
-                                    tbSample.Rows(indiceRow).Cells(5).Value = ""
+                                    tbSample.Rows(indiceRow).Cells(posColumnaQuantity).Value = ""
                                 Else
-                                    tbSample.Rows(indiceRow).Cells(5).Value = CStr(replica.Quantity)
+                                    tbSample.Rows(indiceRow).Cells(posColumnaQuantity).Value = CStr(replica.Quantity)
                                 End If
 
                                 If replica.AverageQuantity = 0.0 Or Double.IsInfinity(replica.AverageQuantity) Or Double.IsNaN(replica.AverageQuantity) Then
-                                    tbSample.Rows(indiceRow).Cells(6).Value = ""
+                                    tbSample.Rows(indiceRow).Cells(posColumnaQuantityAverage).Value = ""
                                 Else
-                                    tbSample.Rows(indiceRow).Cells(6).Value = CType(replica.AverageQuantity, Double)
+                                    tbSample.Rows(indiceRow).Cells(posColumnaQuantityAverage).Value = CType(replica.AverageQuantity, Double)
                                 End If
 
                                 ' A standard deviation of -1 is treated as "no value" and shown
                                 ' blank, like infinity and NaN.
                                 If replica.QuantityStddev = -1.0 Or Double.IsInfinity(replica.QuantityStddev) Or Double.IsNaN(replica.QuantityStddev) Then
-                                    tbSample.Rows(indiceRow).Cells(7).Value = ""
+                                    tbSample.Rows(indiceRow).Cells(posColumnaQuantityStandardDeviation).Value = ""
                                 Else
-                                    tbSample.Rows(indiceRow).Cells(7).Value = CType(replica.QuantityStddev, Double)
+                                    tbSample.Rows(indiceRow).Cells(posColumnaQuantityStandardDeviation).Value = CType(replica.QuantityStddev, Double)
                                 End If
 
                                 If replica.AritmeticalAverageCtSelectedControl <> 0.0 And Not Double.IsInfinity(replica.AritmeticalAverageCtSelectedControl) And Not Double.IsNaN(replica.AritmeticalAverageCtSelectedControl) Then
-                                    tbSample.Rows(indiceRow).Cells(8).Value = CType(replica.AritmeticalAverageCtSelectedControl, Double)
+                                    tbSample.Rows(indiceRow).Cells(posColumnaAritmeticalAverageCtSelectedControl).Value = CType(replica.AritmeticalAverageCtSelectedControl, Double)
                                 Else
-                                    tbSample.Rows(indiceRow).Cells(8).Value = ""
+                                    tbSample.Rows(indiceRow).Cells(posColumnaAritmeticalAverageCtSelectedControl).Value = ""
                                 End If
 
                                 If replica.NormalizedQuantity <> 0.0 And Not Double.IsInfinity(replica.NormalizedQuantity) And Not Double.IsNaN(replica.NormalizedQuantity) Then
-                                    tbSample.Rows(indiceRow).Cells(9).Value = CType(replica.NormalizedQuantity, Double)
+                                    tbSample.Rows(indiceRow).Cells(posColumnaNormalizedQuantity).Value = CType(replica.NormalizedQuantity, Double)
                                 Else
-                                    tbSample.Rows(indiceRow).Cells(9).Value = ""
+                                    tbSample.Rows(indiceRow).Cells(posColumnaNormalizedQuantity).Value = ""
                                 End If
 
                                 If replica.NormalizedQuantityStddev <> 0.0 And Not Double.IsInfinity(replica.NormalizedQuantityStddev) And Not Double.IsNaN(replica.NormalizedQuantityStddev) Then
@@ -182,18 +182,18 @@ nextRow:
         Dim indiceRow As Integer = 0
         If tbSample.Rows.Count > 0 Then
             For Each dtrsample As DataGridViewRow In tbSample.Rows
-                If tbSample.Rows(indiceRow).Cells(1).Value = sampleName Then
-                    If tbSample.Rows(indiceRow).Cells(posColumnaOmit).Value = False And tbSample.Rows(indiceRow).Cells(4).Value = "Standard" Then
+                If tbSample.Rows(indiceRow).Cells(posColumnaSampleName).Value = sampleName Then
+                    If tbSample.Rows(indiceRow).Cells(posColumnaOmit).Value = False And tbSample.Rows(indiceRow).Cells(posColumnaType).Value = "Standard" Then
                         Dim avg As Double = getAverage(tbData.SelectedCells(0).Value, sampleName, "Standard")
-                        tbSample.Rows(indiceRow).Cells(3).Value = CStr(avg)
-                    ElseIf tbSample.Rows(indiceRow).Cells(posColumnaOmit).Value = False And tbSample.Rows(indiceRow).Cells(4).Value = "Unknown" Then
+                        tbSample.Rows(indiceRow).Cells(posColumnaAverage).Value = CStr(avg)
+                    ElseIf tbSample.Rows(indiceRow).Cells(posColumnaOmit).Value = False And tbSample.Rows(indiceRow).Cells(posColumnaType).Value = "Unknown" Then
                         Dim avg As Double = getAverage(tbData.SelectedCells(0).Value, sampleName, "Unknown")
-                        tbSample.Rows(indiceRow).Cells(3).Value = CStr(avg)
-                    ElseIf tbSample.Rows(indiceRow).Cells(posColumnaOmit).Value = False And tbSample.Rows(indiceRow).Cells(4).Value = "" Then
+                        tbSample.Rows(indiceRow).Cells(posColumnaAverage).Value = CStr(avg)
+                    ElseIf tbSample.Rows(indiceRow).Cells(posColumnaOmit).Value = False And tbSample.Rows(indiceRow).Cells(posColumnaType).Value = "" Then
                         Dim avg As Double = getAverage(tbData.SelectedCells(0).Value, sampleName, "")
-                        tbSample.Rows(indiceRow).Cells(3).Value = avg
+                        tbSample.Rows(indiceRow).Cells(posColumnaAverage).Value = avg
                     Else
-                        tbSample.Rows(indiceRow).Cells(3).Value = tbSample.Rows(indiceRow).Cells(2).Value
+                        tbSample.Rows(indiceRow).Cells(posColumnaAverage).Value = tbSample.Rows(indiceRow).Cells(posColumnaCt).Value
                     End If
                 End If
 

@@ -836,17 +836,17 @@ Partial Public Class Form1
 
 #Region "Columns indexs"
 
-    ' Positions of the controls in the sampleTable columns.
+    ' Positions of the columns of the assay grid, tbData.
 
     Public Const posColumnaAssayName As Integer = 0
 
     ''' <summary>
-    ''' The sample grid's column fields are declared as AssayName, colTypeAssay and Column2. Only
+    ''' The assay grid's column fields are declared as AssayName, colTypeAssay and Column2. Only
     ''' the first two have a constant here, so Column2 sits at index 2 with no named position.
     ''' </summary>
     Public Const posColumnaAssayType As Integer = 1
 
-    ' Positions of the controls in the dataTable columns.
+    ' Positions of the columns of the sample grid, tbSample.
 
     Public Const posColumnaId As Integer = 0
 

@@ -323,7 +323,7 @@ Module Module1
         ' Refits for the assay in the grid's current row, so afterwards the shared rLineQ/rLineX
         ' describe that assay, not necessarily the one just processed.
         If Not Form1.tbData.CurrentRow Is Nothing Then
-            getRLineXQ(Form1.tbData.CurrentRow.Cells(0).Value)
+            getRLineXQ(Form1.tbData.CurrentRow.Cells(Form1.posColumnaAssayName).Value)
         End If
     End Sub
 
