@@ -50,23 +50,23 @@ Module Module1
     End Sub
 
     Sub getAllNormalizedQuantityStddev()
-        Dim nlistas As AssayProperties
-        Dim codesm_targget As Collection = New Collection
-        For Each nfilem As String In HashAssay.Keys
-            nlistas = HashAssayPropierties(nfilem)
-            If nlistas.type = "Target" Then
-                codesm_targget.Add(nfilem)
+        Dim properties As AssayProperties
+        Dim targetAssays As New Collection
+        For Each assay As String In HashAssay.Keys
+            properties = HashAssayPropierties(assay)
+            If properties.type = "Target" Then
+                targetAssays.Add(assay)
             End If
         Next
         ' Only Target assays are handled here. The sample key is passed so that control replicates
         ' under the same key are matched.
-        For Each nfilaEstandar As String In codesm_targget
-            Dim currenthashtable As Hashtable = CType(HashAssay(nfilaEstandar), Hashtable)
-            For Each listCurrentFilem As String In currenthashtable.Keys
-                Dim auxsamples As ArrayList = CType(currenthashtable(listCurrentFilem), ArrayList)
-                For Each currentsamplef As Sample In auxsamples
-                    If currentsamplef.Type = "Unknown" And Not currentsamplef.Omit Then
-                        currentsamplef.NormalizedQuantityStddev = getNormalizedQuantityStddev(listCurrentFilem, currentsamplef)
+        For Each targetAssay As String In targetAssays
+            Dim samplesByKey As Hashtable = HashAssay(targetAssay)
+            For Each sampleKey As String In samplesByKey.Keys
+                Dim replicates As ArrayList = samplesByKey(sampleKey)
+                For Each replicate As Sample In replicates
+                    If replicate.Type = "Unknown" And Not replicate.Omit Then
+                        replicate.NormalizedQuantityStddev = getNormalizedQuantityStddev(sampleKey, replicate)
                     End If
                 Next
             Next
@@ -81,39 +81,39 @@ Module Module1
     Function getNormalizedQuantityStddev(ByVal keysample As String, ByRef sampled As Sample)
         ' A zero stddev returns 0 before dividing by the sample's average quantity.
         If sampled.QuantityStddev = 0 Then Return 0
-        Dim percentrelque As Double = sampled.QuantityStddev / sampled.AverageQuantity
-        Dim totalpercentaje As Double
-        Dim sumadendo As Double = 0
-        Dim totalonsumtorium As Double = 0
-        Dim listControlSelected As AssayProperties
-        Dim codesmControlList As ArrayList = New ArrayList
+        Dim sampleRelativeError As Double = sampled.QuantityStddev / sampled.AverageQuantity
+        Dim totalRelativeError As Double
+        Dim sumSquaredStddev As Double = 0
+        Dim sumAverageQuantity As Double = 0
+        Dim properties As AssayProperties
+        Dim controlAssays As New ArrayList
         For Each controlkey As String In HashAssayPropierties.Keys
-            listControlSelected = CType(HashAssayPropierties(controlkey), AssayProperties)
-            If listControlSelected.type = "Selected Control" Then
-                codesmControlList.Add(controlkey)
+            properties = HashAssayPropierties(controlkey)
+            If properties.type = "Selected Control" Then
+                controlAssays.Add(controlkey)
             End If
         Next
-        For Each selectedcontrol As String In codesmControlList
-            Dim currentlist As Hashtable = CType(HashAssay(selectedcontrol), Hashtable)
-            For Each sampleKey As String In currentlist.Keys
-                Dim currentsample_list As ArrayList = CType(currentlist(sampleKey), ArrayList)
+        For Each selectedcontrol As String In controlAssays
+            Dim controlSamples As Hashtable = HashAssay(selectedcontrol)
+            For Each sampleKey As String In controlSamples.Keys
+                Dim replicates As ArrayList = controlSamples(sampleKey)
                 ' Only the first non-omitted Unknown replicate under the matching sample key in
                 ' each control is read, as for the normalisation mean.
-                For Each currentsample As Sample In currentsample_list
+                For Each currentsample As Sample In replicates
                     If sampleKey = keysample And currentsample.Type = "Unknown" And Not currentsample.Omit Then
-                        sumadendo += (currentsample.QuantityStddev) ^ 2
-                        totalonsumtorium += currentsample.AverageQuantity
+                        sumSquaredStddev += (currentsample.QuantityStddev) ^ 2
+                        sumAverageQuantity += currentsample.AverageQuantity
                         Exit For
                     End If
                 Next
             Next
         Next
-        ' If no selected control has this sample key, totalonsumtorium is 0 and Double division
+        ' If no selected control has this sample key, sumAverageQuantity is 0 and Double division
         ' gives Infinity or NaN, not an exception.
-        Dim versuspercentaje As Double = Math.Sqrt(sumadendo) / totalonsumtorium
-        totalpercentaje = versuspercentaje + percentrelque
-        Dim xCtNm As Double = codesmControlList.Count * sampled.AverageQuantity / totalonsumtorium
-        Dim normalizedQuantityStddevSample As Double = totalpercentaje * xCtNm
+        Dim controlRelativeError As Double = Math.Sqrt(sumSquaredStddev) / sumAverageQuantity
+        totalRelativeError = controlRelativeError + sampleRelativeError
+        Dim scale As Double = controlAssays.Count * sampled.AverageQuantity / sumAverageQuantity
+        Dim normalizedQuantityStddevSample As Double = totalRelativeError * scale
         Return normalizedQuantityStddevSample
     End Function
 
@@ -130,11 +130,10 @@ Module Module1
             If Not HashAssay.ContainsKey(assay) Then
                 Exit Sub
             End If
-            Dim linstOneCurrentFile As Hashtable = HashAssay(assay)
-            For Each feature As String In linstOneCurrentFile.Keys
+            Dim samplesByKey As Hashtable = HashAssay(assay)
+            For Each sampleKey As String In samplesByKey.Keys
                 ' The return value is unused; the call writes Average into each replicate.
-                Dim cfeat = getAverage(assay, feature, type)
-                Dim currentlistSample As ArrayList = linstOneCurrentFile(feature)
+                getAverage(assay, sampleKey, type)
             Next
         End If
     End Sub
@@ -149,7 +148,7 @@ Module Module1
     End Sub
 
     Function getAverage(ByVal assay, ByVal sample, ByVal type) As Double
-        Dim HashSamples2 As New Hashtable
+        Dim HashSamples2 As Hashtable
         Dim list As ArrayList
         Dim average As Double = 0
         Dim countreplic As Integer = 0
@@ -171,7 +170,7 @@ Module Module1
                 For Each s As Sample In list
                     ' Average goes to every non-omitted replicate, including those of a type other
                     ' than the filter.
-                    If Not s.Omit Then s.Average = average / countreplic Else
+                    If Not s.Omit Then s.Average = average / countreplic
                 Next
             End If
         End If
@@ -192,17 +191,16 @@ Module Module1
             Exit Sub
         End If
         If HashAssay.Count > 0 Then
-            Dim linstOneCurrentFile As Hashtable = HashAssay(key)
-            For Each feature As String In linstOneCurrentFile.Keys
-                Dim cfeat = getAverageQuantity(key, feature, type)
-                Dim currentlistSample As ArrayList = linstOneCurrentFile(feature)
+            Dim samplesByKey As Hashtable = HashAssay(key)
+            For Each sampleKey As String In samplesByKey.Keys
+                getAverageQuantity(key, sampleKey, type)
             Next
         End If
 
     End Sub
 
     Function getAverageQuantity(ByVal assay, ByVal sample, ByVal type) As Double
-        Dim HashSamples2 As New Hashtable
+        Dim HashSamples2 As Hashtable
         Dim list As ArrayList
         Dim average As Double = 0
         Dim countreplic As Integer = 0
@@ -225,7 +223,7 @@ Module Module1
                 For Each s As Sample In list
                     ' AverageQuantity goes only to non-omitted replicates of the requested type;
                     ' others keep their old value.
-                    If Not s.Omit And s.Type = type Then s.AverageQuantity = average / countreplic Else
+                    If Not s.Omit And s.Type = type Then s.AverageQuantity = average / countreplic
                 Next
             End If
         End If
@@ -237,17 +235,11 @@ Module Module1
     Sub getRLineXQ(ByVal assay As String)
         Dim listaEstandares As New ArrayList
         Dim listaCiclos As New ArrayList
-        Dim promEstandares As Double
-        Dim promCiclos As Double
+        Dim sumX As Double
+        Dim sumY As Double
         Dim sumXY As Double
-        Dim numerosamples As Integer
-        Dim sXcX As Double
-        Dim sYcY As Double
-        Dim xi As Double
-        'logumenador
-        Dim listaConcentracions2 As New ArrayList
-        Dim listaCiclos2 As New ArrayList
-        Dim averageListFile As New Hashtable
+        Dim sumXX As Double
+        Dim averageListFile As Hashtable
 
         averageListFile = getAverages(assay, "Standard")
         For Each element As DictionaryEntry In averageListFile
@@ -257,12 +249,11 @@ Module Module1
                     If IsNumeric(sam.Quantity) Then
                         ' Zero quantities are skipped because Math.Log10(0) is negative infinity.
                         If sam.Quantity = 0 Then Continue For
-                        Dim logvalor As Double = Math.Log10(sam.Quantity)
-                        Dim logave As Double = sam.Ct
-                        listaCiclos.Add(logave)
+                        Dim logQuantity As Double = Math.Log10(sam.Quantity)
+                        listaCiclos.Add(sam.Ct)
                         ' x is rounded to 3 decimals; y is each replicate's own Ct, not the
                         ' replicate average.
-                        listaEstandares.Add(Math.Round(logvalor, 3))
+                        listaEstandares.Add(Math.Round(logQuantity, 3))
                     Else
                         'no es un numero
                     End If
@@ -278,17 +269,15 @@ Module Module1
         For i = 0 To listaEstandares.Count - 1
             Dim valx As Double = listaEstandares(i)
             Dim valy As Double = listaCiclos(i)
-            promEstandares += valx
-            promCiclos += valy
+            sumX += valx
+            sumY += valy
             sumXY += valx * valy
-            sXcX += Math.Pow(valx, 2)
-            sYcY += Math.Pow(valy, 2)
+            sumXX += Math.Pow(valx, 2)
         Next
-        Dim promx As Double = promEstandares / numreplic
-        Dim promy As Double = promCiclos / numreplic
+        Dim promx As Double = sumX / numreplic
+        Dim promy As Double = sumY / numreplic
         Dim sxy As Double = sumXY / numreplic - promx * promy
-        Dim sxx As Double = sXcX / numreplic - Math.Pow(promx, 2)
-        Dim syy As Double = sYcY / numreplic - Math.Pow(promy, 2)
+        Dim sxx As Double = sumXX / numreplic - Math.Pow(promx, 2)
 
         ' Least-squares fit of Ct (y) on log10 quantity (x): slope = sxy/sxx, intercept = mean y -
         ' slope * mean x. Example: (1, 30) and (2, 26.7) give slope -3.3 and intercept 33.3.
@@ -332,7 +321,7 @@ Module Module1
         If Not HashAssay.ContainsKey(assay) Then
             Exit Sub
         End If
-        Dim currentsamples_list As Hashtable = CType(HashAssay(assay), Hashtable)
+        Dim currentsamples_list As Hashtable = HashAssay(assay)
         For Each key As String In currentsamples_list.Keys
             Dim list_specific_sample As ArrayList = currentsamples_list(key)
             Dim list_storage_quantity As ArrayList = New ArrayList()
@@ -340,9 +329,7 @@ Module Module1
                 If Not sam.Omit And sam.Type = "Unknown" Then
                     If IsNumeric(sam.Quantity) Then
                         If sam.Quantity = 0 Then Continue For
-                        Dim logvalor As Double = Math.Log10(sam.Quantity)
-                        Dim logave As Double = sam.Quantity
-                        list_storage_quantity.Add(logave)
+                        list_storage_quantity.Add(sam.Quantity)
                     Else
                         'no es un numero
                     End If
@@ -352,8 +339,8 @@ Module Module1
             ' gives -1, and one value gives NaN. The result is written to every replicate of the
             ' key, omitted or not.
             Dim stddevQ = getStddev(list_storage_quantity)
-            For Each sammp As Sample In list_specific_sample
-                sammp.QuantityStddev = stddevQ
+            For Each replicate As Sample In list_specific_sample
+                replicate.QuantityStddev = stddevQ
             Next
         Next
     End Sub
@@ -379,36 +366,33 @@ Module Module1
 
     Sub getAllAritmeticalAverageQuantity()
         If HashAssay.Count > -1 Then
-            Dim allTargetlist As New Collection
+            Dim controlAssays As New Collection
 
             For Each key As String In HashAssay.Keys
-                Dim currentlist As AssayProperties = CType(HashAssayPropierties(key), AssayProperties)
-                If currentlist.type = "Selected Control" Then
-                    allTargetlist.Add(key)
+                Dim properties As AssayProperties = HashAssayPropierties(key)
+                If properties.type = "Selected Control" Then
+                    controlAssays.Add(key)
 
                 End If
             Next
-            Dim averageCtSelectedControl As Double = 0
-            Dim numeroelem As Integer = 0
-            Dim listTargetAverage As New Hashtable
-            For Each targetassay As String In allTargetlist
-                Dim currenlistectandar As Hashtable = CType(HashAssay(targetassay), Hashtable)
-                For Each currentsamplectrl As String In currenlistectandar.Keys
-                    Dim currentUnlistSample As ArrayList = CType(currenlistectandar(currentsamplectrl), ArrayList)
-                    For Each fileAssay As Sample In currentUnlistSample
-                        If fileAssay.Type = "Unknown" And Not fileAssay.Omit Then
+            Dim controlAverages As New Hashtable
+            For Each controlAssay As String In controlAssays
+                Dim controlSamples As Hashtable = HashAssay(controlAssay)
+                For Each sampleKey As String In controlSamples.Keys
+                    Dim replicates As ArrayList = controlSamples(sampleKey)
+                    For Each replicate As Sample In replicates
+                        If replicate.Type = "Unknown" And Not replicate.Omit Then
                             ' Per sample key, one AverageQuantity is taken from the first
                             ' non-omitted unknown replicate of each selected control. A NaN cannot
                             ' start a list but can be appended to an existing one.
-                            If listTargetAverage.ContainsKey(currentsamplectrl) Then
-                                Dim listfinalconcen As Object = listTargetAverage(currentsamplectrl)
-                                listfinalconcen.add(fileAssay.AverageQuantity)
-                                listTargetAverage(currentsamplectrl) = listfinalconcen
+                            If controlAverages.ContainsKey(sampleKey) Then
+                                Dim averages As Object = controlAverages(sampleKey)
+                                averages.add(replicate.AverageQuantity)
                                 Exit For
-                            ElseIf Not Double.IsNaN(fileAssay.AverageQuantity) Then
-                                Dim listfinalconcen As New ArrayList
-                                listfinalconcen.Add(fileAssay.AverageQuantity)
-                                listTargetAverage.Add(currentsamplectrl, listfinalconcen)
+                            ElseIf Not Double.IsNaN(replicate.AverageQuantity) Then
+                                Dim averages As New ArrayList
+                                averages.Add(replicate.AverageQuantity)
+                                controlAverages.Add(sampleKey, averages)
                                 Exit For
                             End If
                         Else
@@ -418,22 +402,22 @@ Module Module1
             Next
             ' The control values per sample key are reduced to their mean.
             Dim listmedia As New Hashtable
-            For Each keix As String In listTargetAverage.Keys
-                Dim listx As ArrayList = CType(listTargetAverage(keix), ArrayList)
-                Dim callc As Double = getMedia(listx)
-                listmedia.Add(keix, callc)
+            For Each controlSampleKey As String In controlAverages.Keys
+                Dim averagesOfKey As ArrayList = controlAverages(controlSampleKey)
+                Dim mean As Double = getMedia(averagesOfKey)
+                listmedia.Add(controlSampleKey, mean)
             Next
-            listTargetAverage = listmedia
+            controlAverages = listmedia
             For Each assay_key As String In HashAssay.Keys
-                Dim listsamples As Hashtable = CType(HashAssay(assay_key), Hashtable)
+                Dim listsamples As Hashtable = HashAssay(assay_key)
                 For Each sample_key As String In listsamples.Keys
-                    Dim Samples_list As ArrayList = CType(listsamples(sample_key), ArrayList)
+                    Dim Samples_list As ArrayList = listsamples(sample_key)
                     For Each current_sample As Sample In Samples_list
                         If current_sample.Type = "Unknown" And Not current_sample.Omit Then
                             ' This runs over every assay, controls included. A sample key with no
                             ' control entry reads Nothing, which becomes 0, so NormalizedQuantity
                             ' divides by zero.
-                            current_sample.AritmeticalAverageCtSelectedControl = listTargetAverage(sample_key)
+                            current_sample.AritmeticalAverageCtSelectedControl = controlAverages(sample_key)
                             getNormalizedQuantity(current_sample)
                         Else
                             ' Omitted and non-unknown samples are reset to zero, so no earlier
@@ -453,7 +437,7 @@ Module Module1
     ''' and keys with none of that type get an empty list.
     ''' </summary>
     Function getAverages(ByVal assay, ByVal type)
-        Dim HashSamples As New Hashtable
+        Dim HashSamples As Hashtable
         Dim List As ArrayList
         Dim HashAverage As New Hashtable
         If HashAssay.ContainsKey(assay) Then
@@ -463,13 +447,13 @@ Module Module1
                     List = HashSamples(sm)
                     If List.Count > 0 Then
 
-                        Dim listsavine As New ArrayList
+                        Dim samplesOfType As New ArrayList
                         For Each s As Sample In List
                             If s.Type = type Then
-                                listsavine.Add(s)
+                                samplesOfType.Add(s)
                             End If
                         Next
-                        HashAverage.Add(sm, listsavine)
+                        HashAverage.Add(sm, samplesOfType)
                     End If
                 End If
             Next
@@ -489,14 +473,12 @@ Module Module1
     End Function
 
     Function regresionLine(ByVal valx As ArrayList, ByVal valy As ArrayList)
-        Dim sumXY, promx, promy, r2, xc As Double
+        Dim sumXY, promx, promy, r2, efficiency As Double
         Dim equ As String
-        Dim listaEstandares As New ArrayList
-        Dim listaCiclos As New ArrayList
-        Dim promEstandares As Double
-        Dim promCiclos As Double
-        Dim sXcX As Double
-        Dim sYcY As Double
+        Dim sumX As Double
+        Dim sumY As Double
+        Dim sumXX As Double
+        Dim sumYY As Double
         ' Fewer than two points empties the equation and R² labels and returns the input list and
         ' an empty efficiency text.
         If valx.Count <= 1 Then
@@ -507,19 +489,19 @@ Module Module1
         For i = 0 To valx.Count - 1
             Dim valxx As Double = valx(i)
             Dim valyy As Double = valy(i)
-            promEstandares += valxx
-            promCiclos += valyy
+            sumX += valxx
+            sumY += valyy
             sumXY += valxx * valyy
-            sXcX += Math.Pow(valxx, 2)
-            sYcY += Math.Pow(valyy, 2)
+            sumXX += Math.Pow(valxx, 2)
+            sumYY += Math.Pow(valyy, 2)
         Next
 
         Dim numreplic = valx.Count
-        promx = promEstandares / numreplic
-        promy = promCiclos / numreplic
+        promx = sumX / numreplic
+        promy = sumY / numreplic
         Dim sxy As Double = sumXY / numreplic - promx * promy
-        Dim sxx As Double = sXcX / numreplic - promx ^ 2
-        Dim syy As Double = sYcY / numreplic - promy ^ 2
+        Dim sxx As Double = sumXX / numreplic - promx ^ 2
+        Dim syy As Double = sumYY / numreplic - promy ^ 2
         ' Also overwrites the shared rLineQ/rLineX used by regresionLineUnknow.
         rLineQ = -(sxy / sxx * promx) + promy
         rLineX = (sxy / sxx)
@@ -536,15 +518,13 @@ Module Module1
         ' r2 = sxy^2/(sxx*syy). Efficiency = 10^(-1/slope) - 1, so a slope of -3.32 gives about
         ' 1.0, a doubling per cycle.
         r2 = (sxy / (sxx ^ 0.5 * syy ^ 0.5)) ^ 2
-        xc = 10 ^ (-1 / (sxy / sxx)) - 1
+        efficiency = 10 ^ (-1 / (sxy / sxx)) - 1
         Form1.txtChart.Text = equ
         Form1.txtChartR2.Text = "R" & Chr(178) & "= " & Math.Round(r2, 4)
-        Form1.txtCharteficiencia.Text = "PCR efficiency= " & Math.Round(xc, 2)
-        Dim strcoverel As String = "PCR efficiency= " & Math.Round(xc, 2)
+        Form1.txtCharteficiencia.Text = "PCR efficiency= " & Math.Round(efficiency, 2)
+        Dim efficiencyText As String = "PCR efficiency= " & Math.Round(efficiency, 2)
 
-        Dim listaValores As New ArrayList
         Dim listaValoresY As New ArrayList
-        Dim listaValoresX As New ArrayList
 
 
         ' When estadoLineRegresion is False, the returned list of fitted y values is empty.
@@ -555,7 +535,7 @@ Module Module1
             Next
         End If
         'aqui para k no se pierda el control de las lista
-        Return New Object() {listaValoresY, strcoverel}
+        Return New Object() {listaValoresY, efficiencyText}
     End Function
 
     Function getStddev(ByVal valx As ArrayList)
@@ -581,8 +561,6 @@ Module Module1
 
     Function getVarianza(ByVal valx As ArrayList)
         Dim suma As Double
-        Dim listax As New ArrayList
-        Dim listaz As New ArrayList
         ' -1 marks an empty list; getStddev passes it through.
         If valx.Count = 0 Then Return -1
         Dim media As Double = getMedia(valx)
@@ -614,8 +592,8 @@ Module Module1
     Function getSelectedControlList()
         Dim selectedControls As New ArrayList
         For Each key As String In HashAssayPropierties.Keys
-            Dim listpor As AssayProperties = HashAssayPropierties(key)
-            If listpor.type = "Selected Control" Then selectedControls.Add(key)
+            Dim properties As AssayProperties = HashAssayPropierties(key)
+            If properties.type = "Selected Control" Then selectedControls.Add(key)
         Next
 
         Return selectedControls
@@ -628,21 +606,21 @@ Module Module1
     ''' </summary>
     Sub updateAll(ByVal formulario As System.Windows.Forms.Form)
         Using newProgress As ShowProgress = New ShowProgress(formulario, 1, HashAssayPropierties.Count)
-            Dim iiu = 1
+            Dim progress = 1
             For Each key As String In HashAssayPropierties.Keys
-                Dim listpor As AssayProperties = HashAssayPropierties(key)
-                If listpor.type = "Selected Control" Then
+                Dim properties As AssayProperties = HashAssayPropierties(key)
+                If properties.type = "Selected Control" Then
                     updateCurrentAssayValues(key)
-                    newProgress.UpdateProgress(iiu)
-                    iiu += 1
+                    newProgress.UpdateProgress(progress)
+                    progress += 1
                 End If
             Next
             For Each key As String In HashAssayPropierties.Keys
-                Dim listpor As AssayProperties = HashAssayPropierties(key)
-                If listpor.type = "Target" Then
+                Dim properties As AssayProperties = HashAssayPropierties(key)
+                If properties.type = "Target" Then
                     updateCurrentAssayValues(key)
-                    newProgress.UpdateProgress(iiu)
-                    iiu += 1
+                    newProgress.UpdateProgress(progress)
+                    progress += 1
                 End If
             Next
             System.Threading.Thread.Sleep(50)
