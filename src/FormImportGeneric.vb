@@ -102,15 +102,15 @@ Public Class FormImportGeneric
 
         Dim byteArrayImportFile As Byte() = My.Resources.importfilemodel
 
-        Dim saveExcelDocumnetDialog As New SaveFileDialog
-        saveExcelDocumnetDialog.Filter = "CSV Comma Separated Value (*.csv)|*.csv|Text Files Comma Separated Value (*.txt)|*.txt"
+        Dim saveModelDialog As New SaveFileDialog
+        saveModelDialog.Filter = "CSV Comma Separated Value (*.csv)|*.csv|Text Files Comma Separated Value (*.txt)|*.txt"
         ' Defaults the save type to .txt.
-        saveExcelDocumnetDialog.FilterIndex = 2
-        saveExcelDocumnetDialog.RestoreDirectory = True
+        saveModelDialog.FilterIndex = 2
+        saveModelDialog.RestoreDirectory = True
 
         Try
-            If saveExcelDocumnetDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                System.IO.File.WriteAllBytes(saveExcelDocumnetDialog.FileName, byteArrayImportFile)
+            If saveModelDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                System.IO.File.WriteAllBytes(saveModelDialog.FileName, byteArrayImportFile)
                 Dim buttons(2) As String
                 buttons(0) = "Yes"
                 buttons(1) = "No"

@@ -21,9 +21,9 @@ Public Class FormImportOpenArray
             For Each sf In dlgFile.FileNames
                 Dim existe As Boolean = False
 
-                For Each k In lista.Keys
-                    Dim y As String = lista(k)
-                    If y = sf Then
+                For Each key In lista.Keys
+                    Dim path As String = lista(key)
+                    If path = sf Then
                         existe = True
                     End If
                 Next
@@ -45,18 +45,18 @@ Public Class FormImportOpenArray
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         If filesImport.SelectedIndex > -1 Then
-            Dim str As String
-            Dim sa As String
+            Dim item As String
+            Dim index As String
 
-            str = filesImport.SelectedItem.ToString()
+            item = filesImport.SelectedItem.ToString()
 
             ' The key is recovered from the row text, so the "N - name" format must stay in step
             ' with lista, e.g. "3 - run.csv" gives 3.
-            sa = Trim(str.Split("-")(0))
+            index = Trim(item.Split("-")(0))
 
             filesImport.Items.Clear()
 
-            lista.Remove(CType(sa, Integer))
+            lista.Remove(CType(index, Integer))
 
             'hash table temporal
             Dim temp As New Hashtable
@@ -72,11 +72,11 @@ Public Class FormImportOpenArray
 
             For Each ele As String In claves
 
-                Dim ss As String = lista(CType(ele, Integer))
+                Dim path As String = lista(CType(ele, Integer))
                 contador = contador + 1
-                temp.Add(contador, ss)
+                temp.Add(contador, path)
 
-                filesImport.Items.Add(contador & " - " & ss.Substring(ss.LastIndexOf("\") + 1))
+                filesImport.Items.Add(contador & " - " & path.Substring(path.LastIndexOf("\") + 1))
             Next
             lista = temp
 
@@ -112,9 +112,8 @@ Public Class FormImportOpenArray
             e.Graphics.FillRectangle(Brushes.LightGreen, e.Bounds)
         Else
             'for non selected row using alternating color
-            Dim c As Double = If((e.Index Mod 2 = 0), 0, 1)
             ' Even rows keep the background painted by DrawBackground.
-            If (c = 0) Then
+            If e.Index Mod 2 = 0 Then
             Else
                 Using tint As New SolidBrush(ColorTranslator.FromHtml("#d7e7f0"))
                     e.Graphics.FillRectangle(tint, e.Bounds)

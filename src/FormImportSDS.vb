@@ -23,18 +23,18 @@ Public Class FormImportSDS
         Dim result As DialogResult = OpenFileDialog1.ShowDialog()
         If (result = DialogResult.OK) Then
             For Each file As String In OpenFileDialog1.FileNames
-                Dim valida As Boolean = False
-                For Each nn In lista.Keys
-                    Dim vvv2 As String = lista(nn)
+                Dim existe As Boolean = False
+                For Each key In lista.Keys
+                    Dim path As String = lista(key)
 
                     ' A listed path equal to the selected path counts as a match, so that file is
                     ' skipped.
-                    If vvv2 = file Then
-                        valida = True
+                    If path = file Then
+                        existe = True
                     End If
 
                 Next
-                If valida = False Then
+                If existe = False Then
                     contador = contador + 1
                     ' Entries read "number - file name"; Remove parses the number from the text
                     ' before the first hyphen.
@@ -62,12 +62,11 @@ Public Class FormImportSDS
             contador = 0
             Dim claves As New ArrayList(lista.Keys)
             claves.Sort()
-            For Each nn In claves
-                Dim vvv1 As String = nn
-                Dim vvv2 As String = lista(CInt(vvv1))
+            For Each key In claves
+                Dim path As String = lista(CInt(key))
                 contador = contador + 1
-                newlist.Add(contador, vvv2)
-                Me.filesImport.Items.Add(contador & " - " & vvv2.Substring(vvv2.LastIndexOf("\") + 1))
+                newlist.Add(contador, path)
+                Me.filesImport.Items.Add(contador & " - " & path.Substring(path.LastIndexOf("\") + 1))
             Next
             lista = newlist
             Me.Update()
