@@ -24,10 +24,10 @@ Public Class FormGeneStability
         Next
         ' At least two controls are needed to form a pair.
         If valoresControl.Count < 2 Then Return
-        Dim hr As Hashtable = HashAssay(valoresControl(0))
-        For Each key1 As String In hr.Keys
-            Dim variable As ArrayList = hr(key1)
-            For Each sample As Sample In variable
+        Dim firstControlSamples As Hashtable = HashAssay(valoresControl(0))
+        For Each key1 As String In firstControlSamples.Keys
+            Dim replicates As ArrayList = firstControlSamples(key1)
+            For Each sample As Sample In replicates
                 If sample.Omit = False Then
                     valoresSamples.Add(key1)
                 End If
@@ -53,19 +53,19 @@ Public Class FormGeneStability
 
         If error0 Then MsgBox("Error: number of samples is different.")
         For Each key1 As String In valoresControl
-            Dim aux1 As New ArrayList
-            Dim aux2 As New ArrayList
-            Dim hr1 As Hashtable = HashAssay(key1)
-            For Each key2 As String In hr1.Keys
-                Dim aux0 As ArrayList = hr1(key2)
-                For Each sample As Sample In aux0
+            Dim sampleNames As New ArrayList
+            Dim cts As New ArrayList
+            Dim samplesByKey As Hashtable = HashAssay(key1)
+            For Each key2 As String In samplesByKey.Keys
+                Dim replicates As ArrayList = samplesByKey(key2)
+                For Each sample As Sample In replicates
                     If sample.Type = "Unknown" And sample.Omit = False Then
-                        aux1.Add(key2)
-                        aux2.Add(sample.Ct)
+                        sampleNames.Add(key2)
+                        cts.Add(sample.Ct)
                     End If
                 Next
             Next
-            addChart(key1, aux1, aux2)
+            addChart(key1, sampleNames, cts)
         Next
         
     End Sub
@@ -75,10 +75,7 @@ Public Class FormGeneStability
     ''' </summary>
     Private Function getControlGeneStabilityMeasure(ByVal keycontrol) As Object
         Dim avg As Double = 0
-        Dim var As Hashtable = HashAssay(keycontrol)
-        Dim listavar As ArrayList
-        Dim hash1 As New Hashtable
-        Dim hash2 As New Hashtable
+        Dim controlSamples As Hashtable = HashAssay(keycontrol)
         Dim listavar2 As New ArrayList ' listado de las diferencias
         For Each key As String In valoresControl
             If key <> keycontrol Then
@@ -91,7 +88,7 @@ Public Class FormGeneStability
                 For Each key1 As String In HashAssay(key).keys
                     Dim difference As Integer = listavalCT.Count - listavalCT2.Count
 
-                    Dim listasample1 As ArrayList = var(key1)
+                    Dim listasample1 As ArrayList = controlSamples(key1)
                     Dim listasample2 As ArrayList = HashAssay(key).item(key1)
                     If Not IsNothing(listasample1) Then
                         For Each sample1 As Sample In listasample1
@@ -124,9 +121,9 @@ Public Class FormGeneStability
                     ' Zeros are skipped so the ratio and the log stay defined.
                     If listavalCT(i) <> 0 And listavalCT2(i) <> 0 Then
                         ' With normalized values 1 and 0.25, log2(1 / 0.25) = 2.
-                        Dim ternormMu As Object = listavalCT(i) / listavalCT2(i)
-                        ternormMu = Math.Log(ternormMu, 2)
-                        lcontrol.Add(ternormMu)
+                        Dim ratio As Object = listavalCT(i) / listavalCT2(i)
+                        ratio = Math.Log(ratio, 2)
+                        lcontrol.Add(ratio)
                     End If
 
                 Next
