@@ -206,10 +206,8 @@ Public Class FileManager
                         newline = True
                     ElseIf newline Then
                         If filemanagerfile Then
-                            Dim samplesFound As New ArrayList()
                             assayName = contents(1)
                             If HashAssay.ContainsKey(assayName) Then
-                                Dim cts As New Hashtable
                                 Dim hashsamples As New ArrayList()
                                 Dim theSample As New Sample
                                 collectionsample = HashAssay(assayName)

@@ -47,21 +47,21 @@ Partial Public Class Form1
                         Exit For
                     End If
                 Next
-                Dim findeath As Boolean = False
+                Dim found As Boolean = False
                 For Each key As String In hashAssay2.Keys
                     ArrayList2 = hashAssay2.Item(key)
                     For Each samp As Sample In ArrayList2
                         If Not samp.Omit = True And samp.Type = "Standard" And samp.Quantity = quantity Then
-                            findeath = True
+                            found = True
                             Exit For
                         End If
                     Next
-                    If findeath = True Then Exit For
+                    If found = True Then Exit For
                 Next
 
                 ' Skips outer samples with no replicate list or no quantity match in the inner
                 ' assay.
-                If IsNothing(ArrayList1) Or findeath = False Then
+                If IsNothing(ArrayList1) Or found = False Then
                 Else
 
                     Dim sample1 As New Sample
@@ -83,15 +83,15 @@ Partial Public Class Form1
                     ' Id 0 means no qualifying replicate was found. Loaded samples get their ids
                     ' from global_codigoid, which is incremented before each use.
                     If Not sample1.Id = 0 And Not sample2.Id = 0 Then
-                        Dim averageQuantity As Double
+                        Dim deltaCt As Double
                         ' Uses the replicate mean, not a single Ct. For example, 24.3 - 21.1 gives
                         ' 3.2.
-                        averageQuantity = sample1.Average - sample2.Average
+                        deltaCt = sample1.Average - sample2.Average
                         Dim array As New ArrayList
                         Dim aux As New Sample
                         ' The plotted point keeps sample1's quantity, so it sits on the
                         ' log(Quantity) axis. Ct and Average both hold the difference.
-                        aux.AddData(0, averageQuantity, averageQuantity, sample1.Type, sample1.Quantity, False, sample1.FileImported, sample1.group)
+                        aux.AddData(0, deltaCt, deltaCt, sample1.Type, sample1.Quantity, False, sample1.FileImported, sample1.group)
                         array.Add(aux)
                         If table.ContainsKey(genId) = False Then
                             table.Add(genId, array)
@@ -149,11 +149,11 @@ Partial Public Class Form1
                     Next
 
                     If Not sample1.Id = 0 And Not sample2.Id = 0 Then
-                        Dim averageQuantity As Double
-                        averageQuantity = sample1.Average - sample2.Average
+                        Dim deltaCt As Double
+                        deltaCt = sample1.Average - sample2.Average
                         Dim array As New ArrayList
                         Dim aux As New Sample
-                        aux.AddData(0, averageQuantity, averageQuantity, sample1.Type, sample1.Quantity, False, sample1.FileImported, sample1.group)
+                        aux.AddData(0, deltaCt, deltaCt, sample1.Type, sample1.Quantity, False, sample1.FileImported, sample1.group)
                         array.Add(aux)
                         If table1.ContainsKey(genId) = False Then
                             table1.Add(genId, array)
@@ -168,7 +168,7 @@ Partial Public Class Form1
 
 #End Region
 
-#Region "------------------------------------------------------------------------GENERAR_FICHCHARTR_DATOS-EJ-----------------------------------------------------"
+#Region "------------------------------------------------------------------------GENERAR_FICHERO_DATOS-EJ-------------------------------------------------------"
     ''' <summary>
     ''' Replays the cell-click handler for the current row, so moving through the grid with the
     ''' keyboard updates the view the same way a click does.
@@ -226,7 +226,6 @@ Partial Public Class Form1
         Dim omit As Boolean
         Dim input_quantity As String
         Dim flagcolumnas As Boolean
-        Dim iFile As Boolean = False
 
         data = My.Resources.Example_data
         ' Splits on CR only. A trailing LF stays at the start of the next line. This does no harm

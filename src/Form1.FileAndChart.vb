@@ -24,13 +24,13 @@ Partial Public Class Form1
 
             Dim assay As String = tbData.SelectedCells.Item(0).Value
             Dim sample_name As String = tbSample.Rows.Item(row).Cells(posColumnaSampleName).Value
-            Dim type As String = tbSample.Rows.Item(row).Cells(posColumnaCt).Value
+            Dim ct As String = tbSample.Rows.Item(row).Cells(posColumnaCt).Value
             Dim ID As Integer = tbSample.Rows.Item(row).Cells(posColumnaId).Value
 
 
             ' Undetermined samples cannot be omitted. The quantity cell is locked and the handler
             ' returns before any recalculation.
-            If type.CompareTo("Undetermined") = 0 Then
+            If ct.CompareTo("Undetermined") = 0 Then
                 tbSample.Rows(row).Cells(posColumnaQuantity).ReadOnly = True
                 Exit Sub
             End If
@@ -39,7 +39,6 @@ Partial Public Class Form1
             ' do nothing.
             Select Case col
                 Case posColumnaOmit 'omit
-                    Dim check As DataGridViewCheckBoxCell = CType(tbSample.Rows(row).Cells(col), DataGridViewCheckBoxCell)
                     ' On a content click the checkbox still holds its state from before the click.
                     ' So the model gets the opposite of isChecked, and the cell is flipped by hand
                     ' to match.
@@ -48,8 +47,8 @@ Partial Public Class Form1
                     If isChecked Then
                         ' Replicates share a sample name within an assay, so the matching Sample
                         ' is picked from the list by its Id.
-                        Dim hash As New Hashtable : hash = HashAssay.Item(assay)
-                        Dim list As New ArrayList : list = hash.Item(sample_name)
+                        Dim hash As Hashtable = HashAssay.Item(assay)
+                        Dim list As ArrayList = hash.Item(sample_name)
 
                         For Each smp As Sample In list
                             If smp.Id = ID Then
@@ -60,8 +59,8 @@ Partial Public Class Form1
                             End If
                         Next
                     Else
-                        Dim hash As New Hashtable : hash = HashAssay.Item(assay)
-                        Dim list As New ArrayList : list = hash.Item(sample_name)
+                        Dim hash As Hashtable = HashAssay.Item(assay)
+                        Dim list As ArrayList = hash.Item(sample_name)
 
                         For Each smp As Sample In list
                             If smp.Id = ID Then
@@ -223,15 +222,12 @@ Partial Public Class Form1
 
     Public Sub ConvertirADataAssistTool()
 
-        Dim myStream As Stream = Nothing
 
         Dim openFileDialog1 As New OpenFileDialog
         Dim saveFileDialog1 As New SaveFileDialog
 
 
-        Dim archivo As String = ""
         Dim read As String = ""
-        Dim linea As Integer = 1
         Dim fila As String
 
 
@@ -345,7 +341,7 @@ Partial Public Class Form1
             Me.Chart1.Series("Standard").Points.Clear()
             Me.Chart1.Series("Linear regression").Points.Clear()
             Me.Chart1.Series("Unknown").Points.Clear()
-            Dim additive As String = Me.tbData.CurrentRow.Cells(posColumnaAssayName).Value
+            Dim assay As String = Me.tbData.CurrentRow.Cells(posColumnaAssayName).Value
             With Me.Chart1
                 '--reset chart
                 Me.Chart1.ChartAreas.Item("ChartArea1").Area3DStyle.Enable3D = False
@@ -356,11 +352,11 @@ Partial Public Class Form1
             If Not IsNothing(y1comparative) Then
                 y1 = y1comparative
             Else
-                y1 = getAverages(additive, "Standard")
+                y1 = getAverages(assay, "Standard")
             End If
 
-            Dim x1 As New ArrayList
-            Dim y1_ As New ArrayList
+            Dim cts As New ArrayList
+            Dim logQuantities As New ArrayList
             Dim y As Double
 
             For Each lista As DictionaryEntry In y1
@@ -383,8 +379,8 @@ Partial Public Class Form1
                                     y = Math.Log10(qtyValue)
 
                                     sn = smp.Ct
-                                    x1.Add(CDbl(sn))
-                                    y1_.Add(Math.Round(y, 4))
+                                    cts.Add(CDbl(sn))
+                                    logQuantities.Add(Math.Round(y, 4))
                                 End If
 
 
@@ -396,20 +392,20 @@ Partial Public Class Form1
                 Next
             Next
 
-            If y1_.Count > 0 Then
-                ' DataBindXY takes X values first, so y1_ (log quantities) becomes the X axis and
-                ' x1 (Ct) the Y axis.
-                Me.Chart1.Series("Standard").Points.DataBindXY(y1_, x1)
+            If logQuantities.Count > 0 Then
+                ' DataBindXY takes X values first, so the log quantities go on the X axis and the Cts
+                ' on the Y axis.
+                Me.Chart1.Series("Standard").Points.DataBindXY(logQuantities, cts)
             End If
 
             If estadoLineRegresion Then
 
                 ' line(0) holds the fitted values bound against the same X points. line(1) is
                 ' shown in txtCharteficiencia, and an empty value clears the label.
-                Dim line As Array = regresionLine(y1_, x1)
+                Dim line As Array = regresionLine(logQuantities, cts)
 
-                If y1_.Count > 0 Then
-                    Me.Chart1.Series("Linear regression").Points.DataBindXY(y1_, line(0))
+                If logQuantities.Count > 0 Then
+                    Me.Chart1.Series("Linear regression").Points.DataBindXY(logQuantities, line(0))
                 End If
 
 
@@ -428,11 +424,11 @@ Partial Public Class Form1
             End If
 
             If IsNothing(y1comparative) Then
-                'add X2 values
-                Dim x2 As New ArrayList
-                Dim y2 As New ArrayList
+                'add the unknowns' values
+                Dim unknownCts As New ArrayList
+                Dim unknownLogQuantities As New ArrayList
 
-                Dim hash As Hashtable = HashAssay.Item(additive)
+                Dim hash As Hashtable = HashAssay.Item(assay)
 
                 For Each key As String In hash.Keys
                     Dim o As Object = hash.Item(key)
@@ -445,9 +441,9 @@ Partial Public Class Form1
                             If Double.IsInfinity(result) Or Double.IsNaN(result) Then result = 0
 
                             If Not item.Omit Then
-                                x2.Add(item.Ct)
+                                unknownCts.Add(item.Ct)
 
-                                y2.Add(Math.Round(result, 2))
+                                unknownLogQuantities.Add(Math.Round(result, 2))
 
                                 ' Each plotted unknown also has its grid cell refreshed with the
                                 ' value from the regression.
@@ -460,10 +456,10 @@ Partial Public Class Form1
 
 
                 Next
-                If x2.Count > 0 And IsNothing(y1comparative) Then
+                If unknownCts.Count > 0 And IsNothing(y1comparative) Then
                     ' Unknowns use the same axes as the standards: the computed value on X and the
                     ' Ct on Y.
-                    Me.Chart1.Series("Unknown").Points.DataBindXY(y2, x2)
+                    Me.Chart1.Series("Unknown").Points.DataBindXY(unknownLogQuantities, unknownCts)
                 End If
             End If
 

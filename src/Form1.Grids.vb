@@ -286,20 +286,20 @@ Partial Public Class Form1
     End Sub
 
     Sub ComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim constr6 As System.Reflection.ConstructorInfo
+        Dim validatingConstructor As System.Reflection.ConstructorInfo
         ' DataGridViewCellValidatingEventArgs has no public constructor, so its (column, row,
         ' formatted value) constructor is found by reflection. This lets a combo selection run the
         ' validating logic at once instead of waiting for the user to leave the cell. The empty
         ' formatted value is harmless because the type column branch reads the combo text.
-        constr6 = GetType(DataGridViewCellValidatingEventArgs).GetConstructor(System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic, Nothing, New System.Type() {GetType(Integer), GetType(Integer), GetType(Object)}, Nothing)
-        Dim e1 As DataGridViewCellValidatingEventArgs
+        validatingConstructor = GetType(DataGridViewCellValidatingEventArgs).GetConstructor(System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic, Nothing, New System.Type() {GetType(Integer), GetType(Integer), GetType(Object)}, Nothing)
+        Dim validatingArgs As DataGridViewCellValidatingEventArgs
 
         If tbSample.CurrentCell.ColumnIndex = posColumnaType Then
 
             ' Column and row are passed in that order to match the constructor signature found
             ' above.
-            e1 = constr6.Invoke(New Object() {4, tbSample.CurrentRow.Index, ""})
-            tbSample_CellValidating(tbSample, e1)
+            validatingArgs = validatingConstructor.Invoke(New Object() {posColumnaType, tbSample.CurrentRow.Index, ""})
+            tbSample_CellValidating(tbSample, validatingArgs)
         End If
 
 
@@ -412,7 +412,6 @@ Partial Public Class Form1
 
 
                     Dim noAssay As String = tbData.SelectedCells(0).Value
-                    Dim idSearch As Integer = CInt(tbSample.Rows(e.RowIndex).Cells(posColumnaId).Value)
                     Dim control As Object = tbSample.Rows(e.RowIndex).Cells(posColumnaSampleName).Value
                     Dim hashcontrol As Object = HashAssay.Item(noAssay)
                     Dim listSample As Object = hashcontrol.Item(control)
@@ -448,7 +447,6 @@ Partial Public Class Form1
             ' A group change applies only to Unknown rows, and it is copied to every sample in every
             ' assay whose control name equals this row's control.
             Case posColumnaGroup
-                Dim cbo As DataGridViewComboBoxCell = sender.CurrentCell
                 Dim FormattedValue As Object = e.FormattedValue
                 If True Then 'todo el código SELECT
 

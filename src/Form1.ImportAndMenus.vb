@@ -30,7 +30,6 @@ Partial Public Class Form1
             Dim assayname As String
             Dim targetname As String
             Dim ct As String
-            Dim delimitedx As String
 
             Dim targets As Array
 
@@ -76,7 +75,6 @@ Partial Public Class Form1
                     ElseIf detectAssay Then
 
 
-                        Dim sampletarget As New ArrayList
 
                         ' Generic rows take the assay from column 0, the target from column 1 and
                         ' the Ct from column 2. A line with fewer than three fields throws, and
@@ -85,7 +83,6 @@ Partial Public Class Form1
                         'regist assay name    
                         If HashAssay.ContainsKey(assayname) Then
 
-                            Dim hashassay_s As New Hashtable
                             Dim sampleTargetAM As New ArrayList
                             Dim sampleAM As New Sample
                             tablax = HashAssay.Item(assayname)
@@ -303,7 +300,6 @@ Partial Public Class Form1
             Dim assayname As String
             Dim targetname As String
             Dim ct As String
-            Dim delimitedx As String
 
             Dim targets As Array
 
@@ -343,7 +339,6 @@ Partial Public Class Form1
 
                     ElseIf detectAssay Then
 
-                        Dim sampletarget As New ArrayList
 
                         ' OpenArray rows take the assay from column 5, the target from column 22
                         ' and the Ct from column 11. A line with fewer than 23 fields
@@ -353,7 +348,6 @@ Partial Public Class Form1
                         'regist assay name    
                         If HashAssay.ContainsKey(assayname) Then
 
-                            Dim hashassay_s As New Hashtable
                             Dim sampleTargetAM As New ArrayList
                             Dim sampleAM As New Sample
                             tablax = HashAssay.Item(assayname)

@@ -14,12 +14,12 @@ Partial Public Class Form1
         CheckBox1.Checked = True
         Me.Text = My.Application.Info.ProductName
 
-        Dim cboxquantitytype As DataGridViewComboBoxColumn = tbSample.Columns(posColumnaGroup)
+        Dim groupColumn As DataGridViewComboBoxColumn = tbSample.Columns(posColumnaGroup)
         ' Adds an empty entry to the group list so that a row can be left without a group.
         listgroupstr.Add("")
 
-        cboxquantitytype.Items.AddRange(listgroupstr.ToArray())
-        cboxquantitytype.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+        groupColumn.Items.AddRange(listgroupstr.ToArray())
+        groupColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
     End Sub
 
     ''' <summary>
