@@ -110,9 +110,6 @@ Public Class ChartData
             Chart1.DataBindCrossTable(objList, "assay", "sample", "normq", "")
         End If
 
-        Dim assayn As Integer = TABLE.DefaultView.ToTable(True, "assay").Rows.Count
-        Dim samplen As Integer = TABLE.DefaultView.ToTable(True, "sample").Rows.Count
-
         For Each s As Series In Chart1.Series
             s.ToolTip = s.Name
             s.IsValueShownAsLabel = False
@@ -126,19 +123,6 @@ Public Class ChartData
                 s.IsXValueIndexed = False
             End If
         Next
-
-        Dim countpoints As Double = assayn * samplen
-        Dim substract = Math.Log(countpoints / 100) - 4
-        Dim scaleview As Double = 8 + (substract / 100)
-        Dim size As Double = countpoints * scaleview
-
-        Dim minimum As Double = 451.15
-
-        If substract < 0 Then
-            substract = 0
-        End If
-
-        Dim columnwidth = 26 * assayn
 
         With Chart1.ChartAreas(0)
             .Position.Auto = False
@@ -160,10 +144,7 @@ Public Class ChartData
         Dim maxtable As Double = TABLE.Compute("max(normq)", String.Empty)
         Dim mintable As Double = TABLE.Compute("min(normq)", String.Empty)
 
-        Dim range As Double = Math.Abs(maxtable) + Math.Abs(mintable)
-        range = maxtable - mintable
-        Dim exponent As Double = Int(Math.Log(range))
-        Dim ejemplo As Double = 10 ^ exponent
+        Dim range As Double = maxtable - mintable
         Dim multiple As Double = 0.25
         ' Sets a round step for about 20 divisions. For example, min -0.4 and max 3.7 give a step
         ' of 0.2, a minimum of -0.4 and a maximum of 3.8.

@@ -97,7 +97,7 @@ Public Class ChartGroup
                     If media.Count > 0 And Not Double.IsInfinity(dmedia) And Not Double.IsNaN(dmedia) Then
 
                         ' The sample column is always empty, so there is one row per group and
-                        ' assay, and samplecount below is 1.
+                        ' assay.
                         data.Rows.Add(assay, "", dmedia, group)
                     End If
                 End If
@@ -128,19 +128,6 @@ Public Class ChartGroup
             ' One series per assay, with groups along the X axis.
             Chart1.DataBindCrossTable(listx, "assay", "group", "normq", "")
 
-        End If
-
-        Dim assaycount As Integer = data.DefaultView.ToTable(True, "assay").Rows.Count
-        Dim samplecount As Integer = data.DefaultView.ToTable(True, "sample").Rows.Count
-
-
-        Dim width As Double = Math.Log((assaycount * samplecount) / 100) - 4
-        Dim mbytes As Double = (8 + width / 100)
-        Dim maxi As Double = (assaycount * samplecount) * mbytes
-        Dim dt As Double = 451.15
-
-        If width < 0 Then
-            width = 0
         End If
 
 
@@ -174,14 +161,11 @@ Public Class ChartGroup
 
         Dim min As Double = data.Compute("min(normq)", String.Empty)
         Dim max As Double = data.Compute("max(normq)", String.Empty)
-        Dim herror As Double = Math.Abs(min) + Math.Abs(max)
-        herror = max - min
-        Dim exp As Double = Int(Math.Log(herror))
-        Dim maxrango As Double = 10 ^ (exp)
+        Dim range As Double = max - min
         Dim stepvalue As Double = 0.25
         ' Aims for about 20 Y intervals. For min 0 and max 3.7, the step is 0.2 and the axis
         ' maximum is ceil(3.7 / 0.2) * 0.2 = 3.8.
-        stepvalue = CalcStepSize(herror, 20)
+        stepvalue = CalcStepSize(range, 20)
 
         With Chart1.ChartAreas(0).AxisY
             .Maximum = Double.NaN
