@@ -129,8 +129,6 @@ Public Class FileManager
                                 ' change together.
                                 If CDbl(ctstring) = 999 Then
                                     ctstring = "Undetermined"
-                                Else
-                                    ctstring = ctstring
                                 End If
                                 ' The ID column is always written as 1. Open ignores it and gives
                                 ' each sample a new global_codigoid.

@@ -127,7 +127,7 @@ Partial Public Class Form1
                                 If replica.AverageQuantity = 0.0 Or Double.IsInfinity(replica.AverageQuantity) Or Double.IsNaN(replica.AverageQuantity) Then
                                     tbSample.Rows(indiceRow).Cells(posColumnaQuantityAverage).Value = ""
                                 Else
-                                    tbSample.Rows(indiceRow).Cells(posColumnaQuantityAverage).Value = CType(replica.AverageQuantity, Double)
+                                    tbSample.Rows(indiceRow).Cells(posColumnaQuantityAverage).Value = replica.AverageQuantity
                                 End If
 
                                 ' A standard deviation of -1 is treated as "no value" and shown
@@ -135,23 +135,23 @@ Partial Public Class Form1
                                 If replica.QuantityStddev = -1.0 Or Double.IsInfinity(replica.QuantityStddev) Or Double.IsNaN(replica.QuantityStddev) Then
                                     tbSample.Rows(indiceRow).Cells(posColumnaQuantityStandardDeviation).Value = ""
                                 Else
-                                    tbSample.Rows(indiceRow).Cells(posColumnaQuantityStandardDeviation).Value = CType(replica.QuantityStddev, Double)
+                                    tbSample.Rows(indiceRow).Cells(posColumnaQuantityStandardDeviation).Value = replica.QuantityStddev
                                 End If
 
                                 If replica.AritmeticalAverageCtSelectedControl <> 0.0 And Not Double.IsInfinity(replica.AritmeticalAverageCtSelectedControl) And Not Double.IsNaN(replica.AritmeticalAverageCtSelectedControl) Then
-                                    tbSample.Rows(indiceRow).Cells(posColumnaAritmeticalAverageCtSelectedControl).Value = CType(replica.AritmeticalAverageCtSelectedControl, Double)
+                                    tbSample.Rows(indiceRow).Cells(posColumnaAritmeticalAverageCtSelectedControl).Value = replica.AritmeticalAverageCtSelectedControl
                                 Else
                                     tbSample.Rows(indiceRow).Cells(posColumnaAritmeticalAverageCtSelectedControl).Value = ""
                                 End If
 
                                 If replica.NormalizedQuantity <> 0.0 And Not Double.IsInfinity(replica.NormalizedQuantity) And Not Double.IsNaN(replica.NormalizedQuantity) Then
-                                    tbSample.Rows(indiceRow).Cells(posColumnaNormalizedQuantity).Value = CType(replica.NormalizedQuantity, Double)
+                                    tbSample.Rows(indiceRow).Cells(posColumnaNormalizedQuantity).Value = replica.NormalizedQuantity
                                 Else
                                     tbSample.Rows(indiceRow).Cells(posColumnaNormalizedQuantity).Value = ""
                                 End If
 
                                 If replica.NormalizedQuantityStddev <> 0.0 And Not Double.IsInfinity(replica.NormalizedQuantityStddev) And Not Double.IsNaN(replica.NormalizedQuantityStddev) Then
-                                    tbSample.Rows(indiceRow).Cells(posColumnaNormalizedQuantityStandardDeviation).Value = CType(replica.NormalizedQuantityStddev, Double)
+                                    tbSample.Rows(indiceRow).Cells(posColumnaNormalizedQuantityStandardDeviation).Value = replica.NormalizedQuantityStddev
                                 Else
                                     tbSample.Rows(indiceRow).Cells(posColumnaNormalizedQuantityStandardDeviation).Value = ""
                                 End If
