@@ -73,13 +73,13 @@ Partial Public Class Form1
                     ' Order matters: first the assay values are recomputed, then the sample
                     ' averages, then the averaged quantities, and the chart is redrawn from those
                     ' results.
-                    MODULE1.updateCurrentAssayValues(assay)
+                    Module1.updateCurrentAssayValues(assay)
                     updateUIAverage(sample_name)
                     updateUIAverageQuantity()
                     updateChart(Nothing)
 
                 Case posColumnaType 'denominate as standard
-                    MODULE1.updateCurrentAssayValues(assay)
+                    Module1.updateCurrentAssayValues(assay)
                     updateUIAverage(sample_name)
                     updateUIAverageQuantity()
                     updateChart(Nothing)
@@ -434,7 +434,7 @@ Partial Public Class Form1
                     Dim o As Object = hash.Item(key)
                     For Each item As Sample In o
                         If (item.Type = "Unknown") And Not item.Omit Then
-                            Dim result As Double = MODULE1.regresionLineUnknowSample(item)
+                            Dim result As Double = Module1.regresionLineUnknowSample(item)
 
                             ' A non-finite result is plotted as 0 so that chart binding only
                             ' receives finite numbers.

@@ -311,7 +311,7 @@ Partial Public Class Form1
                 If (TypeOf CType(sender, DataGridView).EditingControl Is DataGridViewComboBoxEditingControl) Then
                     Dim cmb As DataGridViewComboBoxEditingControl = DirectCast(CType(sender, DataGridView).EditingControl, DataGridViewComboBoxEditingControl)
                     If Not IsNothing(cmb) Then
-                        Dim dgvSample As DataGridView = DirectCast(cmb.EditingControlDataGridView, DataGridView)
+                        Dim dgvSample As DataGridView = cmb.EditingControlDataGridView
                         Dim FormattedValue As Object = cmb.Text
 
                         ' Text typed into the type combo is added to both the editing control and
@@ -404,16 +404,16 @@ Partial Public Class Form1
                     If (TypeOf CType(sender, DataGridView).EditingControl Is DataGridViewTextBoxEditingControl) Then
                         Dim textbox As DataGridViewTextBoxEditingControl = DirectCast(CType(sender, DataGridView).EditingControl, DataGridViewTextBoxEditingControl)
                         If Not IsNothing(textbox) Then
-                            Dim tb As DataGridView = DirectCast(textbox.EditingControlDataGridView, DataGridView)
+                            Dim dgvSample As DataGridView = textbox.EditingControlDataGridView
                             Dim FormattedValue As Object = textbox.Text
-                            tb.CurrentCell.Value = FormattedValue
+                            dgvSample.CurrentCell.Value = FormattedValue
                         End If
                     End If
 
 
-                    Dim noAssay As String = tbData.SelectedCells(0).Value
+                    Dim assay As String = tbData.SelectedCells(0).Value
                     Dim control As Object = tbSample.Rows(e.RowIndex).Cells(posColumnaSampleName).Value
-                    Dim hashcontrol As Object = HashAssay.Item(noAssay)
+                    Dim hashcontrol As Object = HashAssay.Item(assay)
                     Dim listSample As Object = hashcontrol.Item(control)
                     Dim id As Object = tbSample.Rows(e.RowIndex).Cells(posColumnaId).Value
                     Dim valueQuantity As Object = tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value
@@ -425,7 +425,7 @@ Partial Public Class Form1
                             If Not CStr(valueQuantity) = "" Then
                                 If IsNumeric(valueQuantity) Then
                                     sample.Quantity = CDbl(valueQuantity)
-                                    MagicCell(noAssay, control, sample.Type, CDbl(valueQuantity))
+                                    MagicCell(assay, control, sample.Type, CDbl(valueQuantity))
                                 Else
                                     MsgBox("Quantity Cell must be numeric: " & tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value)
                                     tbSample.Rows(e.RowIndex).Cells(posColumnaQuantity).Value = ""
