@@ -48,12 +48,12 @@ Public Class ChartGroup
             If tassay.type = "Target" Then
                 For Each sample As String In hsample.Keys
                     Dim s As ArrayList = hsample(sample)
-                    For Each blo As Sample In s
-                        If blo.Type = "Unknown" And blo.Omit = False Then
+                    For Each smp As Sample In s
+                        If smp.Type = "Unknown" And smp.Omit = False Then
                             ' Groups come only from Unknown, non-omitted samples of Target assays;
                             ' empty names and duplicates are skipped.
-                            If Not groups.Contains(blo.group) And (Not blo.group = "") Then
-                                groups.Add(blo.group)
+                            If Not groups.Contains(smp.group) And (Not smp.group = "") Then
+                                groups.Add(smp.group)
                             End If
                         End If
                     Next
@@ -75,9 +75,9 @@ Public Class ChartGroup
                 If tassay.type = "Target" Then
                     For Each sample As String In hsample.Keys
                         Dim s As ArrayList = hsample(sample)
-                        For Each blo As Sample In s
-                            If blo.Type = "Unknown" And blo.Omit = False And blo.group = group And (Not Double.IsInfinity(blo.NormalizedQuantity) And Not Double.IsNaN(blo.NormalizedQuantity)) Then
-                                media.Add(blo.NormalizedQuantity)
+                        For Each smp As Sample In s
+                            If smp.Type = "Unknown" And smp.Omit = False And smp.group = group And (Not Double.IsInfinity(smp.NormalizedQuantity) And Not Double.IsNaN(smp.NormalizedQuantity)) Then
+                                media.Add(smp.NormalizedQuantity)
                                 ' Only the first usable replicate in each sample list counts, so
                                 ' every sample adds at most one value to the group's average.
                                 Exit For

@@ -104,12 +104,12 @@ Partial Public Class Form1
         Dim indiceRow As Integer = 0
         If tbSample.Rows.Count > 0 Then
             Dim textoAssay As Object = tbData.CurrentRow.Cells(posColumnaAssayName).Value
-            Dim hashHplate As Hashtable = HashAssay.Item(textoAssay)
+            Dim hashSamples As Hashtable = HashAssay.Item(textoAssay)
             For Each drg As DataGridViewRow In tbSample.Rows
                 Dim textoSample As Object = tbSample.Rows(indiceRow).Cells(posColumnaId).Value
 
-                For Each keyassay As String In hashHplate.Keys
-                    Dim lstReplicas As Object = hashHplate.Item(keyassay)
+                For Each keysample As String In hashSamples.Keys
+                    Dim lstReplicas As Object = hashSamples.Item(keysample)
 
                     For Each replica As Sample In lstReplicas
                         ' A Ct of 999 marks a replica that is skipped and never written to the
